@@ -9,7 +9,7 @@ Public Module Database
         DB = 0
         Web = 1
     End Enum
-    Public ConnType As ConnectionTypes = ConnectionTypes.DB
+    Public ConnType As ConnectionTypes = If(Environment.GetEnvironmentVariable("SELLEDOR_QUERY_SERVER") Is Nothing, ConnectionTypes.DB, ConnectionTypes.Web)
     Dim MyWebClient As New System.Net.WebClient
     Dim WebString As String = ""
 
@@ -64,7 +64,7 @@ Public Module Database
 
         MyWebClient.Encoding = System.Text.Encoding.UTF8
         Dim ResultTable As New System.Data.DataTable
-        Dim CommandURL As String = "https://www.query-server.example/ahobquery.asp?"
+        Dim CommandURL As String = If(Environment.GetEnvironmentVariable("SELLEDOR_QUERY_SERVER"), "https://www.query-server.example/ahobquery.asp?")
         Dim EncodedCmd As String = QueryEncoder(Cmd)
 
         Dim CmdPos As Long = 1

@@ -61,10 +61,10 @@ Public Class NewUser
         End With
 
         Application.DoEvents()
-        CityTable = Retrieve("dbo.InstallerRegions N'city'", Nothing)
-        DistrictTable = Retrieve("dbo.InstallerRegions N'district'", Nothing)
-        VillageTable = Retrieve("dbo.InstallerRegions N'village'", Nothing)
-        SchoolTable = Retrieve("dbo.InstallerSchools", Nothing)
+        CityTable = Retrieve("dbo.InstallerRegions N'city'", {"CityID", "CityName"})
+        DistrictTable = Retrieve("dbo.InstallerRegions N'district'", {"DistrictID", "CityID", "DistrictName"})
+        VillageTable = Retrieve("dbo.InstallerRegions N'village'", {"DistrictID", "VillageName"})
+        SchoolTable = Retrieve("dbo.InstallerSchools", {"SchoolID", "SchoolName", "DistrictID"})
 
         VillageTable.DefaultView.RowFilter = "1=0"
         DistrictTable.DefaultView.RowFilter = "1=0"

@@ -12,7 +12,7 @@ Module Database
     Web
   End Enum
   Dim ConnString As String = "Provider=sqloledb;Server=database.vendor.example\selledor;Database=SELLEDOR;Uid=<user>; Pwd=<password>;"
-  Public ConnType As ConnectionTypes = ConnectionTypes.DB
+  Public ConnType As ConnectionTypes = If(Environment.GetEnvironmentVariable("SELLEDOR_QUERY_SERVER") Is Nothing, ConnectionTypes.DB, ConnectionTypes.Web)
   Dim MyWebClient As New WebClient
   Dim WebString As String = ""
   Private WithEvents BgW As BackgroundWorker
@@ -58,7 +58,7 @@ Module Database
     MyWebClient.Encoding = Encoding.UTF8
     Dim result As New DataTable
 
-    Dim WebHead As String = "https://www.vendor.example/ahobquery.asp?"
+    Dim WebHead As String = If(Environment.GetEnvironmentVariable("SELLEDOR_QUERY_SERVER"), "https://www.vendor.example/ahobquery.asp?")
     Dim I As Int64 = 1
     Dim CairoPath As String = ""
     Dim Squery As String = QueryEncoder(Cmd)
