@@ -3,20 +3,13 @@ Partial Public Class AppForm
 
 #Region "Public declerations"
 
-    Dim Started As DateTime
 
 #End Region
 
 #Region "Private declerations"
 
-    Dim CursorHanded As Boolean
 
-    Dim ClickedButton As String
 
-    Dim LogoBounds As RectangleF
-    Dim LogoMoving As Boolean
-    Dim LogoAcceleration As Single
-    Dim LogoManipulation As Boolean
 
 #End Region
 
@@ -389,7 +382,6 @@ Partial Public Class AppForm
         Invalidate(New Rectangle(0, 0, 1920 * AppScale.Width, 60 * AppScale.Height))
     End Sub
 
-    Dim ControlExplanation As String
 
     Private Sub ExplainButton(ByVal Explanation As String)
         ButtonExplanation = Explanation

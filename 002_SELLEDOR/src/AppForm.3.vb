@@ -6,17 +6,10 @@ Imports System.Data.SqlClient
 Partial Public Class AppForm
     Inherits System.Windows.Forms.Form
 
-    Dim FaderRectangleBrush As SolidBrush
-
-    Dim GreetingMessageSize As SizeF
-
-    Dim CurrentLogoFrame As Integer
 
 
-    Dim HeaderBrush As SolidBrush
-    Dim FooterBrush As SolidBrush
-    Dim HeaderTextBrush As SolidBrush
-    Dim HeaderText As String
+
+
 
     '*******************************************************
 

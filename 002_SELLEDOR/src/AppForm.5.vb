@@ -8,7 +8,6 @@ Imports System.Runtime.InteropServices
 Partial Public Class AppForm
     Inherits System.Windows.Forms.Form
 
-    Private LogoCanBeManipulated As Boolean
 
     ''' <summary>
     ''' Rebuilds the main menu for the current user. It sets which buttons are shown and enabled,

@@ -40,7 +40,7 @@ Public Class Gui
     ''' With ToDraw False the text is only stored. It appears after the next call that draws, and
     ''' until then TextAdded keeps its value.
     ''' </summary>
-    Public Sub AddText(ByVal TxtString As String, ByVal TxtFontFamily As String, ByVal TxtFontSize As Single, ByVal TxtBrush As SolidBrush, ByVal TxtBounds As Rectangle, ByVal ToDraw As Boolean, Optional ByVal ToRender As Boolean = False, Optional ByVal TxtLines As Boolean = False, Optional ByVal ScrambleMode As Graphic.TextScramble = Graphic.TextScramble.Plain, Optional ByVal RightAlign As Boolean = False)
+    Public Sub AddText(ByVal TxtString As String, ByVal TxtFontFamily As String, ByVal TxtFontSize As Single, ByVal TxtBrush As SolidBrush, ByVal TxtBounds As Rectangle, Optional ByVal ToDraw As Boolean = False, Optional ByVal ToRender As Boolean = False, Optional ByVal TxtLines As Boolean = False, Optional ByVal ScrambleMode As Graphic.TextScramble = Graphic.TextScramble.Plain, Optional ByVal RightAlign As Boolean = False)
         'RightAlign: when ticked it right aligns the text eg: version blah blah
         T = New AdditionalTextStructure
         With T
@@ -57,7 +57,7 @@ Public Class Gui
         AdditionalTexts.Add(T)
         If ToDraw Then DrawTexts()
     End Sub
-    Public Sub AddBitmap(ByVal FileName As String, ByVal InBounds As Rectangle, ByVal SBounds As Rectangle, ByVal ToDraw As Boolean)
+    Public Sub AddBitmap(ByVal FileName As String, ByVal InBounds As Rectangle, ByVal SBounds As Rectangle, Optional ByVal ToDraw As Boolean = False)
         B = New AdditionalBitmapStructure
         With B
             ' The stored image takes the scaled size of InBounds, and the SBounds area of the file
@@ -74,7 +74,7 @@ Public Class Gui
         AdditionalBitmaps.Add(B)
         If ToDraw Then DrawTexts()
     End Sub
-    Public Sub AddBitmap(ByVal ImgBmp As Bitmap, ByVal InBounds As Rectangle, ByVal SBounds As Rectangle, ByVal ToDraw As Boolean)
+    Public Sub AddBitmap(ByVal ImgBmp As Bitmap, ByVal InBounds As Rectangle, ByVal SBounds As Rectangle, Optional ByVal ToDraw As Boolean = False)
         B = New AdditionalBitmapStructure
         With B
             .Image = New Bitmap(CInt(InBounds.Width * AppScale.Width), CInt(InBounds.Height * AppScale.Height), Imaging.PixelFormat.Format32bppArgb)
@@ -87,7 +87,7 @@ Public Class Gui
         AdditionalBitmaps.Add(B)
         If ToDraw Then DrawTexts()
     End Sub
-    Public Sub AddBitmap(ByVal ImageBmp As Bitmap, ByVal InPoint As Point, ByVal ToDraw As Boolean)
+    Public Sub AddBitmap(ByVal ImageBmp As Bitmap, ByVal InPoint As Point, Optional ByVal ToDraw As Boolean = False)
         B = New AdditionalBitmapStructure
         With B
             ' A clone is stored, so ClearAdditions can dispose it without touching the caller's

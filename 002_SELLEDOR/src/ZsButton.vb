@@ -1369,6 +1369,47 @@ Public Class ZsButton
             End If
         End Get
     End Property
+    ''' <summary>
+    ''' As DisabledImage; a stage button shows the picture of its StageStatus.
+    ''' </summary>
+    Public ReadOnly Property EnabledImage() As Bitmap
+        Get
+            If IsCheckButton = True AndAlso IsChecked = True Then
+                Return BmpEnabledChecked
+            ElseIf IsCheckButton = True AndAlso IsChecked = False Then
+                Return BmpEnabledUnchecked
+            ElseIf IsSprite = True Then
+                Return Spritefinished
+            ElseIf ButtonIsStage Or ButtonIsStageCenter Then
+                Return StageBitmaps(UserStageStatus)
+            ElseIf TextAdded = True Then
+                Return TextedEnabled
+            Else
+                Return BmpEnabled
+            End If
+        End Get
+    End Property
+    ''' <summary>
+    ''' As DisabledImage; a stage centre has one hovered picture, other stage buttons one per
+    ''' StageStatus.
+    ''' </summary>
+    Public ReadOnly Property HoveredImage() As Bitmap
+        Get
+            If IsCheckButton = True AndAlso IsChecked = True Then
+                Return BmpHoveredChecked
+            ElseIf IsCheckButton = True AndAlso IsChecked = False Then
+                Return BmpHoveredUnchecked
+            ElseIf IsSprite = True Then
+                Return Spritefinished
+            ElseIf ButtonIsStage Then
+                Return StageBitmapsHovered(UserStageStatus)
+            ElseIf TextAdded = True Then
+                Return TextedHovered
+            Else
+                Return BmpHovered
+            End If
+        End Get
+    End Property
     Public ReadOnly Property Name() As String
         Get
             Return ZsName

@@ -33,6 +33,27 @@ Public Class FlippingNumbers
 
     End Sub
 
+    ''' <summary>
+    ''' Fills a set with the case and the 15 faces InitNumbers loaded, scaled to one character of
+    ''' CharSize layout pixels on this screen: each face half is half the case's height.
+    ''' </summary>
+    Public Sub Generate(ByVal FlipSet As FlipBitmapset, ByVal CharSize As SizeF)
+        Dim CharWidth As Integer = Math.Max(1, CInt(CharSize.Width * AppScale.Width))
+        Dim CharHeight As Integer = Math.Max(2, CInt(CharSize.Height * AppScale.Height))
+        FlipSet.CharCase = Scaled(FlCase, CharWidth, CharHeight)
+        For idx As Byte = 0 To 14
+            FlipSet.UpSide(idx) = Scaled(UpSides(idx), CharWidth, CharHeight \ 2)
+            FlipSet.DownSide(idx) = Scaled(DnSides(idx), CharWidth, CharHeight \ 2)
+        Next
+    End Sub
+
+    Private Function Scaled(ByVal Source As Bitmap, ByVal Width As Integer, ByVal Height As Integer) As Bitmap
+        Scaled = New Bitmap(Width, Height, Imaging.PixelFormat.Format32bppArgb)
+        G = Graphics.FromImage(Scaled)
+        G.DrawImage(Source, New Rectangle(0, 0, Width, Height))
+        G.Dispose()
+    End Function
+
 End Class
 
 Public Class FlipBitmapset
