@@ -237,15 +237,15 @@ Public Class AlmeRexulumu
         Button1.Enabled = False
         AppRoot = KurPath.Text
         ' The three folders are made before the loop because WriteAllBytes does not create missing
-        ' folders. "RES" and "res" differ only in case, which Windows path lookup ignores.
+        ' folders. They are named in the case the files are written to.
         If Not IO.Directory.Exists(AppRoot) Then
             IO.Directory.CreateDirectory(AppRoot)
         End If
-        If Not IO.Directory.Exists(AppRoot & "\RES") Then
-            IO.Directory.CreateDirectory(AppRoot & "\RES")
+        If Not IO.Directory.Exists(AppRoot & "\res") Then
+            IO.Directory.CreateDirectory(AppRoot & "\res")
         End If
-        If Not IO.Directory.Exists(AppRoot & "\RES\AUDIO") Then
-            IO.Directory.CreateDirectory(AppRoot & "\RES\AUDIO")
+        If Not IO.Directory.Exists(AppRoot & "\res\audio") Then
+            IO.Directory.CreateDirectory(AppRoot & "\res\audio")
         End If
 
         Dim Pth As String = ""

@@ -813,12 +813,22 @@ Public Class NewUser
 
     Private Sub FilterDistricts(ByVal sender As Object, ByVal e As System.EventArgs)
         DistrictTable.DefaultView.RowFilter = "CityID=" & CityCombo.SelectedValue("CityID")
+        SelectFirst(DistrictCombo)
         FilterVillages(Nothing, Nothing)
     End Sub
 
     Private Sub FilterVillages(ByVal sender As Object, ByVal e As System.EventArgs)
         VillageTable.DefaultView.RowFilter = "DistrictID=" & DistrictCombo.SelectedValue("DistrictID")
         SchoolTable.DefaultView.RowFilter = VillageTable.DefaultView.RowFilter
+        SelectFirst(SchoolCombo)
+    End Sub
+
+    ''' <summary>
+    ''' A combo whose filtered list was empty keeps no selection when rows come back under Mono;
+    ''' this selects the first row, as Windows does.
+    ''' </summary>
+    Private Sub SelectFirst(ByVal Combo As ComboBox)
+        If Combo IsNot Nothing AndAlso Combo.SelectedIndex < 0 AndAlso Combo.Items.Count > 0 Then Combo.SelectedIndex = 0
     End Sub
 
     Sub Dispose()
