@@ -142,7 +142,7 @@ Module QueryServer
                 Return T("schools")
             Case "createnewuser"
                 If User(A(1)) IsNot Nothing Then Return One("EXISTS")
-                T("users").Add(A.Take(12).Concat({"0"}).ToArray())
+                T("users").Add({A(1), A(2), A(0), A(3), A(4), A(5), A(6), A(7), A(8), A(9), A(10), A(11), "0"})
                 Save()
                 Return One("OK")
             Case "activatelicence"
@@ -205,7 +205,7 @@ Module QueryServer
                 For Each Stage As String In Stages()
                     Dim Status As String = "DISABLED"
                     If Stars.ContainsKey(Stage) Then
-                        Status = "COMPLETED" & If(Stage.StartsWith("P") Or Stage = "GR", "", Stars(Stage))
+                        Status = "COMPLETED" & If(Stage.Length = 2, "", Stars(Stage))
                     ElseIf Not Opened Then
                         Status = "ENABLED"
                         Opened = True
@@ -409,6 +409,10 @@ Module QueryServer
         Return New String(Samples.Select(Function(v) ChrW(CInt(Math.Min(Math.Max(1, v), 9999)))).ToArray())
     End Function
 
+    ''' <summary>
+    ''' A user row: login, password, e-mail, full name, nickname, gender, birth date, district id,
+    ''' village, school id, grade, class, sponsor id.
+    ''' </summary>
     Function User(Login As String) As String()
         Return T("users").FirstOrDefault(Function(r) r(0) = Login)
     End Function

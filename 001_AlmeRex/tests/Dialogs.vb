@@ -1,0 +1,24 @@
+Imports System.Windows.Forms
+
+''' <summary>
+''' Runs a step of the program's own code and closes every modal dialog it opens (MsgBox and the
+''' like), giving back their captions in order.
+''' </summary>
+Public Module Dialogs
+    Public Function Captions(ByVal Steps As Action) As List(Of String)
+        Dim Seen As New List(Of String)
+        Dim Closer As New Timer With {.Interval = 50}
+        AddHandler Closer.Tick, Sub()
+                                    For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+                                        If Open.Modal Then
+                                            Seen.Add(Open.Text)
+                                            Open.Close()
+                                        End If
+                                    Next
+                                End Sub
+        Closer.Start()
+        Steps()
+        Closer.Stop()
+        Return Seen
+    End Function
+End Module
