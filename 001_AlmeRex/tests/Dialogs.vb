@@ -10,7 +10,7 @@ Public Module Dialogs
         Dim Closer As New Timer With {.Interval = 50}
         AddHandler Closer.Tick, Sub()
                                     For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToList()
-                                        If Open.Modal Then
+                                        If Open.Modal AndAlso Open.Visible AndAlso Open.IsHandleCreated Then
                                             Seen.Add(Open.Text)
                                             Open.Close()
                                         End If

@@ -295,7 +295,7 @@ Partial Public Class AppForm
 
 
 
-            SponsorBitmap = Image.FromFile(AppRoot & Files(0))
+            SponsorBitmap = Image.FromFile(GdiPath(AppRoot & Files(0)))
             Dim wTime As Long = 0
 
             Dim f As New SponsorForm
@@ -305,7 +305,7 @@ Partial Public Class AppForm
 
             With f
                 .Bounds = AppBounds
-                .BackgroundImage = Image.FromFile(AppRoot & Files(1))
+                .BackgroundImage = Image.FromFile(GdiPath(AppRoot & Files(1)))
                 .Show(Me)
 
 
@@ -330,7 +330,7 @@ Partial Public Class AppForm
 
 
                 For i = 2 To Files.Length - 1
-                    .BackgroundImage = Image.FromFile(AppRoot & Files(i))
+                    .BackgroundImage = Image.FromFile(GdiPath(AppRoot & Files(i)))
 
                     If InStr(Files(i), "_mesaj") > 0 Then
                         .StartWaitKey()

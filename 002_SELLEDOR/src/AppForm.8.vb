@@ -238,7 +238,7 @@ Partial Public Class AppForm
             ' image is scaled to the full AppBounds size.
             CurrentBg = New Bitmap(AppBounds.Width, AppBounds.Height, Imaging.PixelFormat.Format32bppArgb)
             G = Graphics.FromImage(CurrentBg)
-            Dim Bm As Bitmap = Bitmap.FromFile(AppRoot & "res\" & ChBgImage & ".zsb")
+            Dim Bm As Bitmap = Bitmap.FromFile(GdiPath(AppRoot & "res\" & ChBgImage & ".zsb"))
             G.DrawImage(Bm, New Rectangle(0, 0, AppBounds.Width, AppBounds.Height), _
                         New Rectangle(0, 0, 3840, 2160), GraphicsUnit.Pixel) : Bm.Dispose()
 

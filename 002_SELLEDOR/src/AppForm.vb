@@ -168,7 +168,9 @@ Partial Public Class AppForm
         FormTimer.Enabled = False
         ' Detach the handler so Antre runs only once. FormTimer is reused later for the logo.
         RemoveHandler FormTimer.Tick, AddressOf Antre
-        FadeIn()
+        ' Run after this tick returns: the greeting waits on FormTimer's next ticks, which a timer
+        ' does not deliver from inside its own Tick under Mono.
+        BeginInvoke(New MethodInvoker(AddressOf FadeIn))
     End Sub
 
     Private Sub FinaliseApp(ByVal sender As Object, ByVal e As FormClosingEventArgs) Handles Me.FormClosing

@@ -181,7 +181,7 @@ Partial Public Class AppForm
     Private Function ShowCert(ByVal StageID As String) As DialogResult
         ' The chest image is a 2x2 sheet of 3840x2160 tiles: P1 top left, P2 top right, P3 bottom
         ' left and GR bottom right. It must be at least 7680x4320.
-        Dim MyChestSource As Bitmap = CType(Image.FromFile(AppRoot + "res\chests.zsi"), Bitmap)
+        Dim MyChestSource As Bitmap = CType(Image.FromFile(GdiPath(AppRoot + "res\chests.zsi")), Bitmap)
         Dim PrintArea As New Bitmap(3840, 2160, System.Drawing.Imaging.PixelFormat.Format32bppArgb)
         Dim MyG As Graphics = Graphics.FromImage(PrintArea)
         Dim MySrcR As New Rectangle
@@ -230,7 +230,7 @@ Partial Public Class AppForm
         If File.Exists(My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\SELLEDOR Sertifikaları\" & MyCertTitle & ".jpg") Then
             File.Delete(My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\SELLEDOR Sertifikaları\" & MyCertTitle & ".jpg")
         End If
-        PrintArea.Save(My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\SELLEDOR Sertifikaları\" & MyCertTitle & ".jpg")
+        PrintArea.Save(GdiPath(My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\SELLEDOR Sertifikaları\" & MyCertTitle & ".jpg"))
         MyC.TopMost = True
         MyC.Bounds = AppBounds
         MyC.ShowDialog()

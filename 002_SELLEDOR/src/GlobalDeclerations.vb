@@ -6,6 +6,13 @@ Module GlobalDeclerations
   Public AppBounds As Rectangle
   Public AppLngID As Int64 = 0
   Public AppRoot As String
+  ''' <summary>
+  ''' A path for the image loads, which reach GDI+ as written: backslashes become this system's
+  ''' separator (a no-op on Windows).
+  ''' </summary>
+  Public Function GdiPath(ByVal FilePath As String) As String
+    Return FilePath.Replace("\"c, IO.Path.DirectorySeparatorChar)
+  End Function
   Public AppScale As SizeF
   Public AppScreen As Int32
   Public AppLogoHeigth As Single

@@ -64,7 +64,7 @@ Public Class Gui
             ' res\FileName.zsi under AppRoot is stretched into it.
             .Image = New Bitmap(CInt(InBounds.Width * AppScale.Width), CInt(InBounds.Height * AppScale.Height), Imaging.PixelFormat.Format32bppArgb)
             G = Graphics.FromImage(.Image)
-            G.DrawImage(Image.FromFile(AppRoot & "res\" & FileName & ".zsi"), New Rectangle(0, 0, .Image.Width, .Image.Height), SBounds, GraphicsUnit.Pixel)
+            G.DrawImage(Image.FromFile(GdiPath(AppRoot & "res\" & FileName & ".zsi")), New Rectangle(0, 0, .Image.Width, .Image.Height), SBounds, GraphicsUnit.Pixel)
             'will dispose of the graphic once it is finished as the bitmap is stored
             G.Dispose()
             ' Bitmap bounds are scaled when added, unlike text bounds, which are scaled when
@@ -241,7 +241,7 @@ Public Class Gui
         RaiseEvent GuiProgressChanged(Nothing, Nothing)
         G = Graphics.FromImage(GuiBitmap)
         RaiseEvent GuiProgressChanged(Nothing, Nothing)
-        G.DrawImage(Image.FromFile(AppRoot & "res\" & inImage & ".zsg"), New Rectangle(0, 0, GuiBounds.Width, GuiBounds.Height), SourceBounds, GraphicsUnit.Pixel)
+        G.DrawImage(Image.FromFile(GdiPath(AppRoot & "res\" & inImage & ".zsg")), New Rectangle(0, 0, GuiBounds.Width, GuiBounds.Height), SourceBounds, GraphicsUnit.Pixel)
         'Draw the caption
         RaiseEvent GuiProgressChanged(Nothing, Nothing)
         S = G.MeasureString(Caption, CaptionFont)

@@ -56,7 +56,7 @@ Public Class IntroForm
 		AppSound.StopBg()
 
 		'Preapre rainbow texture
-		Dim BgPicFS As Bitmap = Bitmap.FromFile(AppRoot & "res\introbrush.zso")
+		Dim BgPicFS As Bitmap = Bitmap.FromFile(GdiPath(AppRoot & "res\introbrush.zso"))
 		Dim BgPic As New Bitmap(Width, Height, Imaging.PixelFormat.Format32bppArgb)
 		Dim GBmp As Graphics = Graphics.FromImage(BgPic)
 		' A 3840x2160 source region is scaled to the form size.

@@ -34,7 +34,7 @@ Public Class ScoreBoardClass
     Public FxQueue As New Collections.ObjectModel.Collection(Of String)
     Public FxChannel As Byte = 35
     Function Startup_Initialise() As Boolean
-        Dim Scoreboards As Bitmap = Bitmap.FromFile(AppRoot & "res\scoreboard.zsi")
+        Dim Scoreboards As Bitmap = Bitmap.FromFile(GdiPath(AppRoot & "res\scoreboard.zsi"))
         LN_SemiColon(0) = 10 : LN_SemiColon(1) = 11 : LN_Point(0) = 12 : LN_Point(1) = 13
         'create our level numbers
         For i = 0 To 9

@@ -273,7 +273,7 @@ Public Class StartUpForm
         ' scaling. The source images are read as 3840x2160, twice the 1920x1080 reference.
         BgOpening = New Bitmap(AppBounds.Width, AppBounds.Height, Imaging.PixelFormat.Format32bppArgb)
         UpdateProgress()
-        Tbmp = Image.FromFile(AppRoot & "res\opening.zsb")
+        Tbmp = Image.FromFile(GdiPath(AppRoot & "res\opening.zsb"))
         UpdateProgress()
         G = Graphics.FromImage(BgOpening)
         UpdateProgress()
@@ -286,7 +286,7 @@ Public Class StartUpForm
 
         BgMain = New Bitmap(AppBounds.Width, AppBounds.Height, Imaging.PixelFormat.Format32bppArgb)
         UpdateProgress()
-        Tbmp = Image.FromFile(AppRoot & "res\main.zsb")
+        Tbmp = Image.FromFile(GdiPath(AppRoot & "res\main.zsb"))
         UpdateProgress()
         G = Graphics.FromImage(BgMain)
         UpdateProgress()
@@ -303,7 +303,7 @@ Public Class StartUpForm
     ''' </summary>
     Private Sub LoadObjects()
 
-        Dim Otbmp As Bitmap = Image.FromFile(AppRoot & "res\objects.zso")
+        Dim Otbmp As Bitmap = Image.FromFile(GdiPath(AppRoot & "res\objects.zso"))
         UpdateProgress()
         ' Rectangle is a structure, so Nothing gives an empty rectangle whose fields are filled in
         ' the loop.
@@ -340,7 +340,7 @@ Public Class StartUpForm
         Otbmp.Dispose()
         UpdateProgress()
 
-        Otbmp = Image.FromFile(AppRoot & "res\reviewobjects.zso")
+        Otbmp = Image.FromFile(GdiPath(AppRoot & "res\reviewobjects.zso"))
         UpdateProgress()
         ' The reviewobjects sheet is read at twice the target size: 200x200 becomes 100x100,
         ' 360x120 becomes 180x60 and 160x80 becomes 80x40. Each result is then scaled by AppScale.
@@ -1489,7 +1489,7 @@ Public Class StartUpForm
         Guis.Add(GuiMenu)
         UpdateProgress()
 
-        Dim MainMenuBmp As Bitmap = Image.FromFile(AppRoot & "res\mainmenu.zbt")
+        Dim MainMenuBmp As Bitmap = Image.FromFile(GdiPath(AppRoot & "res\mainmenu.zbt"))
         UpdateProgress()
         ' An upper bound of 17 gives 18 entries, one per menu button.
         Dim MenuBox1(17) As Rectangle
@@ -1683,17 +1683,17 @@ Public Class StartUpForm
         ' later button that needs them has to load them again.
         Dim H(5) As Bitmap
         UpdateProgress()
-        H(0) = Image.FromFile(AppRoot & "res\stgclck.zbt")
+        H(0) = Image.FromFile(GdiPath(AppRoot & "res\stgclck.zbt"))
         UpdateProgress()
-        H(1) = Image.FromFile(AppRoot & "res\stgcenb.zbt")
+        H(1) = Image.FromFile(GdiPath(AppRoot & "res\stgcenb.zbt"))
         UpdateProgress()
-        H(2) = Image.FromFile(AppRoot & "res\stgccom.zbt")
+        H(2) = Image.FromFile(GdiPath(AppRoot & "res\stgccom.zbt"))
         UpdateProgress()
-        H(3) = Image.FromFile(AppRoot & "res\stgchvr.zbt")
+        H(3) = Image.FromFile(GdiPath(AppRoot & "res\stgchvr.zbt"))
         UpdateProgress()
-        H(4) = Image.FromFile(AppRoot & "res\stgnrm.zbt")
+        H(4) = Image.FromFile(GdiPath(AppRoot & "res\stgnrm.zbt"))
         UpdateProgress()
-        H(5) = Image.FromFile(AppRoot & "res\stghvr.zbt")
+        H(5) = Image.FromFile(GdiPath(AppRoot & "res\stghvr.zbt"))
         UpdateProgress()
 
         For S As Integer = 0 To 206
@@ -1742,8 +1742,8 @@ Public Class StartUpForm
         UpdateProgress()
         GuiExcercises.Visible = False
         ' Both sheets are disposed once all 14 buttons are built.
-        Dim T1 As Bitmap = Image.FromFile(AppRoot & "res\excercises.zbt")
-        Dim T2 As Bitmap = Image.FromFile(AppRoot & "res\leftright.zbt")
+        Dim T1 As Bitmap = Image.FromFile(GdiPath(AppRoot & "res\excercises.zbt"))
+        Dim T2 As Bitmap = Image.FromFile(GdiPath(AppRoot & "res\leftright.zbt"))
         ' Eight exercise tiles sit on a 4 by 2 grid, with columns 480 pixels apart from x 52 and
         ' rows at y 132 and 492. Each tile reads a 2250x470 area of the exercise sheet.
         BtnExcercises(0) = New ZsButton("FE-1", T1, False, New Rectangle(52, 132, 375, 235), New Rectangle(2300, 520, 2250, 470), New Rectangle() {New Rectangle(65, 145, 350, 210)}, New String() {"r"}, "Sol - sağ göz kasları güçlendirme alıştırması", "", Nothing, "Impact", 18, Nothing)
@@ -1879,7 +1879,7 @@ Public Class StartUpForm
         Guis.Add(GuiGameMenu)
         UpdateProgress()
 
-        Dim GameMenuBmp As Bitmap = Image.FromFile(AppRoot & "res\gamemenu.zbt")
+        Dim GameMenuBmp As Bitmap = Image.FromFile(GdiPath(AppRoot & "res\gamemenu.zbt"))
         UpdateProgress()
 
         ' The four game-menu buttons sit 150 pixels apart (y 290, 440, 590, 740). Each reads a
@@ -1951,7 +1951,7 @@ Public Class StartUpForm
         UpdateProgress()
         Guis.Add(GuiFindObjectsGame)
         UpdateProgress()
-        Dim ObjBmp As Bitmap = Image.FromFile(AppRoot & "res\findobject.zsf")
+        Dim ObjBmp As Bitmap = Image.FromFile(GdiPath(AppRoot & "res\findobject.zsf"))
         UpdateProgress()
         Dim SetNum(9, 9) As Integer
         UpdateProgress()
@@ -2192,7 +2192,7 @@ Public Class StartUpForm
         UpdateProgress()
         Guis.Add(GuiMatchObjectsGame)
         UpdateProgress()
-        ObjBmp = Image.FromFile(AppRoot & "res\matchobject.zsf")
+        ObjBmp = Image.FromFile(GdiPath(AppRoot & "res\matchobject.zsf"))
         UpdateProgress()
         ' ReDim without Preserve clears the table, and all 100 cells are set again below.
         ReDim SetNum(9, 9)
@@ -2348,7 +2348,7 @@ Public Class StartUpForm
         UpdateProgress()
         GuiCatchNumbersGame.AddBitmap("findobject", New Rectangle(0, 0, 1920, 1080), New Rectangle(0, 0, 3840, 2160), True)
         UpdateProgress()
-        ObjBmp = Image.FromFile(AppRoot & "res\flyingobjects.zsi")
+        ObjBmp = Image.FromFile(GdiPath(AppRoot & "res\flyingobjects.zsi"))
         ' 101 buttons share ten sprites, because the source column is FO Mod 10. Button 37 reads x
         ' 700 of row 0, so the sheet must be at least 1000 pixels wide.
         For FO As Integer = 0 To 100

@@ -274,7 +274,7 @@ Public Class ZsButton
             RaiseEvent ButtonProgrssChanged(Nothing, Nothing)
             ' Check strips are read from AppRoot\res\<FileName>.zbc; a missing or unreadable file
             ' throws from Image.FromFile.
-            Dim SourceBitmap As Bitmap = Image.FromFile(AppRoot & "res\" & FileName & ".zbc")
+            Dim SourceBitmap As Bitmap = Image.FromFile(GdiPath(AppRoot & "res\" & FileName & ".zbc"))
             RaiseEvent ButtonProgrssChanged(Nothing, Nothing)
             ' Positioned at 0,0 here because it serves as the drawing target inside each state
             ' bitmap. The button's real position is applied only after all states are drawn.
@@ -358,7 +358,7 @@ Public Class ZsButton
             Dim SourceBounds As New Rectangle(SBounds.X, SBounds.Y, SBounds.Width / 3, SBounds.Height)
             RaiseEvent ButtonProgrssChanged(Nothing, Nothing)
             ' Plain strips use the .zbt extension rather than .zbc.
-            Dim SourceBitmap As Bitmap = Image.FromFile(AppRoot & "res\" & FileName & ".zbt")
+            Dim SourceBitmap As Bitmap = Image.FromFile(GdiPath(AppRoot & "res\" & FileName & ".zbt"))
             RaiseEvent ButtonProgrssChanged(Nothing, Nothing)
             ButtonBounds = New Rectangle(0, 0, TBounds.Width * AppScale.Width, TBounds.Height * AppScale.Height)
             RaiseEvent ButtonProgrssChanged(Nothing, Nothing)

@@ -10,7 +10,7 @@ Public Class FlippingNumbers
     ''' at least 380 * 16 = 6080 pixels wide.
     ''' </summary>
     Public Sub InitNumbers()
-        Dim FlipSheet As Bitmap = Bitmap.FromFile(AppRoot & "res\flipping.zsi")
+        Dim FlipSheet As Bitmap = Bitmap.FromFile(GdiPath(AppRoot & "res\flipping.zsi"))
 
         Dim idx As Integer
         FlCase = New Bitmap(380, 540, Imaging.PixelFormat.Format32bppArgb)

@@ -1,0 +1,25 @@
+Imports System.Drawing
+Imports System.Windows.Forms
+
+''' <summary>
+''' The program's start against the query server replacement, which test.sh starts with
+''' --install on this repository's 002_SELLEDOR folder.
+''' </summary>
+Public Class StartTests
+    Private Shared ReadOnly Install As String = IO.Path.GetFullPath(IO.Path.Combine(AppContext.BaseDirectory, "../../../../")) & "/"
+
+    <Fact>
+    Public Sub RightSizedResSetGoesOnToLoading()
+        SELLEDOR.Setting.MySetting("Install Path") = Install
+        Using Start As New SELLEDOR.StartUpForm
+            Start.Show()
+            Assert.Equal(Install, SELLEDOR.GlobalDeclerations.AppRoot)
+            Assert.Equal(98, SELLEDOR.GlobalDeclerations.FileList.Rows.Count)
+            Assert.Equal(5000, SELLEDOR.GlobalDeclerations.FixedComboTimeout)
+            Assert.True(IO.File.Exists(Install & "res/main.zsb"))
+        End Using
+        For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+            Open.Dispose()
+        Next
+    End Sub
+End Class
