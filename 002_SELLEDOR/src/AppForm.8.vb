@@ -69,11 +69,11 @@ Partial Public Class AppForm
                     Case "SP-R" : ExcSpeed += 1
                     Case "TM-L" : ExcDuration -= 1
                     Case "TM-R" : ExcDuration += 1
+                    Case Else : StartPopObject(ClickedZsButton.Name)
                 End Select
 
                 ' The loop then calls PrintExcercises again, which clamps, saves and redraws the
                 ' changed value.
-                StartPopObject(ClickedZsButton.Name)
 
             End If
 
