@@ -11,7 +11,7 @@ runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tool
 work=$(mktemp -d)
 port=$(python3 -c 'import socket; s = socket.socket(); s.bind(("127.0.0.1", 0)); print(s.getsockname()[1])')
 dotnet stubs/QueryServer/bin/Debug/net10.0/QueryServer.dll --port "$port" --state "$work/state.txt" \
-  --install "$PWD/002_SELLEDOR" > "$work/server.log" 2>&1 &
+  --release "$PWD/002_SELLEDOR" > "$work/server.log" 2>&1 &
 server=$!
 trap 'kill $server; rm -rf "$work"' EXIT
 until grep -q "Query server" "$work/server.log"; do sleep 0.2; done

@@ -4,17 +4,17 @@
 ' it, and what users do, kept in a state file between runs. Each command is parsed into a name and
 ' arguments; no command text reaches an SQL engine. The licence server is not rebuilt here:
 ' ActivateLicence always refuses and IsDemo keeps every user in demo mode.
-' Usage: QueryServer [--port 5077] [--state FILE] [--install FOLDER]
+' Usage: QueryServer [--port 5077] [--state FILE] [--release FOLDER] [--build 1773]
 Imports System.Net
 Imports System.Text
 
 Module QueryServer
-    Const ServerBuild As String = "1773"
+    Dim ServerBuild As String = "1773"
     Const ComboTimeout As String = "5000"
     Dim Tables As New Dictionary(Of String, List(Of String()))
     Dim Buffers As New Dictionary(Of String, StringBuilder)
     Dim StatePath As String = IO.Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.UserProfile), ".selledor-query-server.txt")
-    Dim InstallPath As String = ""
+    Dim ReleasePath As String = ""
     Dim Failures As New Dictionary(Of String, Integer)
     Dim LockedUntil As New Dictionary(Of String, Date)
 
@@ -24,7 +24,8 @@ Module QueryServer
             Select Case Args(i)
                 Case "--port" : Port = Args(i + 1)
                 Case "--state" : StatePath = Args(i + 1)
-                Case "--install" : InstallPath = Args(i + 1)
+                Case "--release" : ReleasePath = Args(i + 1)
+                Case "--build" : ServerBuild = Args(i + 1)
             End Select
         Next
         Load(IO.Path.Combine(AppContext.BaseDirectory, "seed.txt"))
@@ -318,14 +319,14 @@ Module QueryServer
     End Function
 
     ''' <summary>
-    ''' The res files of the install folder as they are on disk, with backslashes as the program
-    ''' writes its paths.
+    ''' The res files of the release (the folder given with --release, which holds res\ as the
+    ''' installer ships it) as they are on disk, with backslashes as the program writes its paths.
     ''' </summary>
     Function ResourceList() As List(Of String())
         Dim Rows As New List(Of String())
-        If InstallPath = "" OrElse Not IO.Directory.Exists(IO.Path.Combine(InstallPath, "res")) Then Return Rows
-        For Each FilePath As String In IO.Directory.GetFiles(IO.Path.Combine(InstallPath, "res"), "*", IO.SearchOption.AllDirectories).OrderBy(Function(f) f, StringComparer.Ordinal)
-            Rows.Add({CStr(Rows.Count + 1), "0", IO.Path.GetRelativePath(InstallPath, FilePath).Replace("/", "\"), CStr(New IO.FileInfo(FilePath).Length)})
+        If ReleasePath = "" OrElse Not IO.Directory.Exists(IO.Path.Combine(ReleasePath, "res")) Then Return Rows
+        For Each FilePath As String In IO.Directory.GetFiles(IO.Path.Combine(ReleasePath, "res"), "*", IO.SearchOption.AllDirectories).OrderBy(Function(f) f, StringComparer.Ordinal)
+            Rows.Add({CStr(Rows.Count + 1), "0", IO.Path.GetRelativePath(ReleasePath, FilePath).Replace("/", "\"), CStr(New IO.FileInfo(FilePath).Length)})
         Next
         Return Rows
     End Function
