@@ -20,7 +20,7 @@ export HOME="$work" MONO_IOMAP=all LD_LIBRARY_PATH="$PWD/stubs/winmm"
 export SELLEDOR_QUERY_SERVER="http://127.0.0.1:$port/ahobquery.asp?"
 status=0
 for dll in 001_AlmeRex/tests/bin/Debug/net48/AlmeRex.Tests.dll 002_SELLEDOR/tests/bin/Debug/net48/SELLEDOR.Tests.dll; do
-  xvfb-run -a mono "$runner" "$dll" -parallel none -verbose | tee -a "$work/results" || status=1
+  xvfb-run -a -s "-screen 0 1280x720x24" mono "$runner" "$dll" -parallel none -verbose | tee -a "$work/results" || status=1
 done
 awk '/Total:/ { gsub(",", ""); t += $3; e += $5; f += $7; s += $9 }
      END { printf "%d passed, %d failed, %d skipped\n", t - e - f - s, e + f, s }' "$work/results"

@@ -1,0 +1,90 @@
+Imports System.Windows.Forms
+Imports SELLEDOR.GlobalDeclerations
+
+''' <summary>
+''' The program's everyday jobs, run in this process against the query server replacement.
+''' </summary>
+Public Class JobTests
+
+    Private Shared Sub NewAccount(ByVal Login As String)
+        SELLEDOR.Database.Retrieve("dbo.CreateNewUser N'a@b.c',N'" & Login & "',N'parola',N'Deniz Ak',N'deniz',N'1','2011-01-01',601,N'MERKEZ',1,3,N'B'")
+    End Sub
+
+    <Fact>
+    Public Sub LoginRefusesAWrongPasswordThenOpensTheMenu()
+        Boot()
+        NewAccount("giris1")
+        Run((Function() GuiLogin.Visible, Sub() LogIn("giris1", "yanlis")),
+            (Function() GuiMsgBox.Visible, Sub() Click("MsgOk")),
+            (Function() Not GuiMsgBox.Visible, Sub() Assert.Equal("", SelledorUsr)),
+            (Function() GuiLogin.Visible, Sub() LogIn("giris1", "parola")))
+        Assert.True(GuiMenu.Visible)
+        Assert.Equal("giris1", SelledorUsr)
+        Assert.True(CBool(Field("DemoSession")))
+        Dim Menu = GuiMenu.GuiButtons.ToDictionary(Function(B) B.Name)
+        Assert.True(Menu("Menu 1").Enabled)
+        Assert.False(Menu("Menu 3").Enabled)
+        Run((Function() True, Sub() Click("Menu 13")))
+        Assert.True(GuiLogin.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub ThirdWrongPasswordLocksTheLoginOut()
+        Boot()
+        NewAccount("giris2")
+        Run((Function() GuiLogin.Visible, Sub() LogIn("giris2", "yanlis")),
+            (Function() GuiMsgBox.Visible, Sub() Click("MsgOk")),
+            (Function() Not GuiMsgBox.Visible, Sub() LogIn("giris2", "yanlis")),
+            (Function() GuiMsgBox.Visible, Sub() Click("MsgOk")),
+            (Function() Not GuiMsgBox.Visible, Sub() LogIn("giris2", "yanlis")),
+            (Function() GuiMsgBox.Visible, Sub() Click("MsgOk")),
+            (Function() Not GuiMsgBox.Visible, Sub() LogIn("giris2", "parola")),
+            (Function() GuiMsgBox.Visible, Sub() Click("MsgOk")))
+        Assert.Equal("", SelledorUsr)
+        Assert.True(GuiLogin.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub StagesMapShowsStatesAndBlocksARepeat()
+        Boot()
+        NewAccount("asama1")
+        SELLEDOR.Database.Retrieve("dbo.SetUserStars N'asama1',N'parola',N'01-1',4")
+        Dim Messages As New List(Of String)
+        Run((Function() GuiLogin.Visible, Sub() LogIn("asama1", "parola")),
+            (Function() GuiMenu.Visible, Sub() Click("Menu 1")),
+            (Function() GuiStages.Visible, Sub()
+                                               Dim Stage = GuiStages.GuiButtons.ToDictionary(Function(B) B.StageID)
+                                               Assert.Equal(SELLEDOR.ZsButton.StageSituations.Star4, Stage("01-1").StageStatus)
+                                               Assert.True(Stage("01-2").Enabled)
+                                               Assert.False(Stage("01-3").Enabled)
+                                               Click("01-1")
+                                           End Sub),
+            (Function() Application.OpenForms.OfType(Of SELLEDOR.MessengerForm).Any(Function(F) F.Visible),
+             Sub()
+                 Dim Messenger As SELLEDOR.MessengerForm = Application.OpenForms.OfType(Of SELLEDOR.MessengerForm).First()
+                 Messages.Add(Messenger.Label1.Text)
+                 Messenger.Button1.PerformClick()
+             End Sub),
+            (Function() Not Application.OpenForms.OfType(Of SELLEDOR.MessengerForm).Any(), Sub() App.ClickedKey = Keys.Escape))
+        Assert.Equal({"Önce diğer aşamaları tamamlayın."}, Messages)
+        Assert.True(GuiMenu.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub CertificateIsSavedAndShown()
+        Boot()
+        NewAccount("belge1")
+        SelledorUsr = "belge1"
+        Dim Folder As String = FileIO.SpecialDirectories.MyDocuments & "/SELLEDOR Sertifikaları"
+        Dim Shown As List(Of String) = Captions(Sub() Invoke("ShowCert", "P1"))
+        Assert.Equal({"CertForm"}, Shown)
+        Assert.Single(IO.Directory.GetFiles(Folder, "SELLEDOR 1. Kur başarı belgesi*.jpg"))
+    End Sub
+
+    <Fact>
+    Public Sub SurveyOpensAndCloses()
+        Boot()
+        Assert.Equal({"Anket"}, Captions(Sub() Invoke("ShowAnket")))
+    End Sub
+
+End Class
