@@ -70,6 +70,59 @@ Public Class JobTests
         Assert.True(GuiMenu.Visible)
     End Sub
 
+    ''' <summary>
+    ''' Reads the story on the info screen: starts, waits past the 3 s minimum, stops, answers every
+    ''' question rightly and commits; a key closes the review once its stars have shown.
+    ''' </summary>
+    Private Shared Function ReadAndAnswer() As (Ready As Func(Of Boolean), Act As Action)()
+        Dim Started As Date = Date.MaxValue
+        Return {(Function() GuiStoryInfo.Visible, Sub()
+                                                      Started = Now
+                                                      App.ClickedKey = Keys.Enter
+                                                  End Sub),
+                (Function() (Now - Started).TotalSeconds > 3.5, Sub() App.ClickedKey = Keys.Enter),
+                (Function() GuiStoryQuestions.Visible, Sub()
+                                                           For i As Byte = 0 To 9
+                                                               BtnQuestions(i, If(AppStory.Answer(i), 0, 1)).Checked = True
+                                                           Next
+                                                       End Sub),
+                (Function() BtnQuestionsCompleted.Enabled, Sub()
+                                                               Click("questionscompleted")
+                                                               Started = Now
+                                                           End Sub),
+                (Function() GuiReadReview.Visible AndAlso (Now - Started).TotalSeconds > 12, Sub() App.ClickedKey = Keys.Enter)}
+    End Function
+
+    <Fact>
+    Public Sub LevelTestIsReadAnsweredAndRecorded()
+        Boot()
+        NewAccount("seviye1")
+        Dim Steps As New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
+            (Function() GuiLogin.Visible, Sub() LogIn("seviye1", "parola")),
+            (Function() GuiMenu.Visible, Sub() Click("Menu 0")),
+            (Function() GuiMsgBox.Visible, Sub() Click("MsgOk"))}
+        Steps.AddRange(ReadAndAnswer())
+        Run(Steps.ToArray())
+        Assert.True(GuiMenu.Visible)
+        Assert.True(CLng(SELLEDOR.Database.Retrieve("dbo.GetLastReadingPerformance N'seviye1',N'parola'").Rows(0)(5)) > 0)
+    End Sub
+
+    <Fact>
+    Public Sub StageReadingSendsItsStarsAndOpensTheNextStage()
+        Boot()
+        NewAccount("okuma1")
+        Dim Steps As New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
+            (Function() GuiLogin.Visible, Sub() LogIn("okuma1", "parola")),
+            (Function() GuiMenu.Visible, Sub() Click("Menu 1")),
+            (Function() GuiStages.Visible, Sub() Click("01-1"))}
+        Steps.AddRange(ReadAndAnswer())
+        Steps.Add((Function() GuiStages.Visible, Sub() App.ClickedKey = Keys.Escape))
+        Run(Steps.ToArray())
+        Dim Progress = SELLEDOR.Database.Retrieve("dbo.GetUserProgress N'okuma1',N'parola'").Rows.Cast(Of Data.DataRow)().ToDictionary(Function(R) CStr(R(0)), Function(R) CStr(R(1)))
+        Assert.StartsWith("COMPLETED", Progress("01-1"))
+        Assert.Equal("ENABLED", Progress("01-2"))
+    End Sub
+
     <Fact>
     Public Sub CertificateIsSavedAndShown()
         Boot()

@@ -16,7 +16,10 @@ Public Class StartTests
             Assert.Equal(Install, SELLEDOR.GlobalDeclerations.AppRoot)
             Assert.Equal(98, SELLEDOR.GlobalDeclerations.FileList.Rows.Count)
             Assert.Equal(5000, SELLEDOR.GlobalDeclerations.FixedComboTimeout)
-            Assert.True(IO.File.Exists(Install & "res/main.zsb"))
+            ' Loading starts on the Starter's first tick; it is stopped here.
+            Dim Starter As Timer = CType(GetType(SELLEDOR.StartUpForm).GetProperty("Starter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Start), Timer)
+            Assert.True(Starter.Enabled)
+            Starter.Enabled = False
         End Using
         For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToList()
             Open.Dispose()
