@@ -124,6 +124,62 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub ExerciseArrowChangesTheSettingWithoutAPopRun()
+        Boot()
+        NewAccount("egzersiz1")
+        Dim Objects As Integer = 0
+        Run((Function() GuiLogin.Visible, Sub() LogIn("egzersiz1", "parola")),
+            (Function() GuiMenu.Visible, Sub() Click("Menu 2")),
+            (Function() GuiExcercises.Visible, Sub() Click("OB-R")),
+            (Function() True, Sub()
+                                  Objects = CInt(Field("ExcObjects"))
+                                  Assert.True(GuiExcercises.Visible)
+                                  Assert.False(GuiObjectPopInfo.Visible)
+                                  App.ClickedKey = Keys.Escape
+                              End Sub))
+        Assert.Equal(2, Objects)
+        Assert.True(GuiMenu.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub ObjectPopStageCountsAnswersAndSendsItsStars()
+        Boot()
+        NewAccount("nesne1")
+        SELLEDOR.Database.Retrieve("dbo.SetUserStars N'nesne1',N'parola',N'01-1',3")
+        SELLEDOR.Database.Retrieve("dbo.SetUserStars N'nesne1',N'parola',N'01-2',3")
+        ' The objects pop at the pace of the last reading: 6000 words a minute is 10 ms each.
+        SELLEDOR.Database.Retrieve("dbo.SubmitReadingPerformance N'nesne1',N'parola',N'01-1',1,6000,24000,10000,10,N''")
+        ' Four rounds; the first answer of round 0 is wrong, which costs one star.
+        Dim Answered As Date = Date.MaxValue
+        Dim Wrong As SELLEDOR.ZsButton = Nothing
+        Dim RightButton = Function(Round As Integer) BtnObjectPopQuestions.First(Function(B) B.TextValue = AppPOExc.ExcAnswer(Round).ToString())
+        Dim Steps As New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
+            (Function() GuiLogin.Visible, Sub() LogIn("nesne1", "parola")),
+            (Function() GuiMenu.Visible, Sub() Click("Menu 1")),
+            (Function() GuiStages.Visible, Sub() Click("01-3")),
+            (Function() GuiObjectPopInfo.Visible, Sub() App.ClickedKey = Keys.Enter),
+            (Function() GuiObjectPopQuestion.Visible, Sub()
+                                                          Wrong = BtnObjectPopQuestions.First(Function(B) B IsNot RightButton(0))
+                                                          Click(Wrong)
+                                                      End Sub),
+            (Function() Not Wrong.Enabled AndAlso Field("ClickedZsButton") Is Nothing, Sub() Click(RightButton(0)))}
+        For Round As Integer = 1 To 3
+            Dim This As Integer = Round
+            Steps.Add((Function() GuiObjectPopInfo.Visible, Sub() App.ClickedKey = Keys.Enter))
+            Steps.Add((Function() GuiObjectPopQuestion.Visible, Sub()
+                                                                    Click(RightButton(This))
+                                                                    Answered = Now
+                                                                End Sub))
+        Next
+        Steps.Add((Function() GuiObjectPopReview.Visible AndAlso (Now - Answered).TotalSeconds > 12, Sub() App.ClickedKey = Keys.Enter))
+        Steps.Add((Function() GuiStages.Visible, Sub() App.ClickedKey = Keys.Escape))
+        Run(Steps.ToArray())
+        Dim Progress = SELLEDOR.Database.Retrieve("dbo.GetUserProgress N'nesne1',N'parola'").Rows.Cast(Of Data.DataRow)().ToDictionary(Function(R) CStr(R(0)), Function(R) CStr(R(1)))
+        Assert.Equal("COMPLETED4", Progress("01-3"))
+        Assert.Equal("ENABLED", Progress("01-4"))
+    End Sub
+
+    <Fact>
     Public Sub CertificateIsSavedAndShown()
         Boot()
         NewAccount("belge1")

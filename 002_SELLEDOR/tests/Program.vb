@@ -21,7 +21,11 @@ Public Module Program
     End Sub
 
     Public Sub Click(ByVal Name As String)
-        Invoke("ClickHandler", Guis.SelectMany(Function(G) G.GuiButtons).First(Function(B) (B.Name = Name Or B.StageID = Name) AndAlso B.Visible), EventArgs.Empty)
+        Click(Guis.SelectMany(Function(G) G.GuiButtons).First(Function(B) (B.Name = Name Or B.StageID = Name) AndAlso B.Visible))
+    End Sub
+
+    Public Sub Click(ByVal Button As SELLEDOR.ZsButton)
+        Invoke("ClickHandler", Button, EventArgs.Empty)
     End Sub
 
     Public Sub Boot()
@@ -46,14 +50,20 @@ Public Module Program
     Public Sub Run(ParamArray Steps() As (Ready As Func(Of Boolean), Act As Action))
         Dim Started As Integer = 0, Finished As Integer = 0, Failure As Exception = Nothing
         Dim Ticker As New Timer With {.Interval = 20}
+        Dim Deadline As Date = Now.AddSeconds(300)
         AddHandler Ticker.Tick, Sub()
-                                    If Started < Steps.Length AndAlso Steps(Started).Ready() Then
+                                    ' A failed or stuck run presses Escape until the program's
+                                    ' waiting loops let go.
+                                    If Failure IsNot Nothing OrElse Now > Deadline Then
+                                        App.ClickedKey = Keys.Escape
+                                    ElseIf Started < Steps.Length AndAlso Steps(Started).Ready() Then
                                         Dim Act As Action = Steps(Started).Act
                                         Started += 1
                                         App.BeginInvoke(Sub()
                                                             Try
                                                                 Act()
                                                             Catch Problem As Exception
+                                                                Console.WriteLine(Problem)
                                                                 Failure = Problem
                                                             End Try
                                                             Finished += 1
@@ -61,8 +71,7 @@ Public Module Program
                                     End If
                                 End Sub
         Ticker.Start()
-        Dim Deadline As Date = Now.AddSeconds(90)
-        Do Until Finished = Steps.Length OrElse Now > Deadline
+        Do Until Finished = Steps.Length OrElse Now > Deadline OrElse Failure IsNot Nothing
             Application.DoEvents()
             Threading.Thread.Sleep(5)
         Loop
