@@ -25,6 +25,7 @@ Partial Class Licencer
         Me.Label1 = New System.Windows.Forms.Label()
         Me.LicenceText = New System.Windows.Forms.MaskedTextBox()
         Me.ActivateButton = New System.Windows.Forms.Button()
+        Me.CloseButton = New System.Windows.Forms.Button()
         Me.SuspendLayout()
         '
         'Label1
@@ -53,13 +54,24 @@ Partial Class Licencer
         Me.ActivateButton.TabIndex = 2
         Me.ActivateButton.Text = "Etkinleştir"
         '
+        'CloseButton
+        '
+        Me.CloseButton.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.CloseButton.Location = New System.Drawing.Point(330, 100)
+        Me.CloseButton.Name = "CloseButton"
+        Me.CloseButton.Size = New System.Drawing.Size(138, 32)
+        Me.CloseButton.TabIndex = 3
+        Me.CloseButton.Text = "Kapat"
+        '
         'Licencer
         '
         Me.AcceptButton = Me.ActivateButton
-        Me.ClientSize = New System.Drawing.Size(480, 110)
+        Me.CancelButton = Me.CloseButton
+        Me.ClientSize = New System.Drawing.Size(480, 145)
         Me.Controls.Add(Me.Label1)
         Me.Controls.Add(Me.LicenceText)
         Me.Controls.Add(Me.ActivateButton)
+        Me.Controls.Add(Me.CloseButton)
         Me.FormBorderStyle = System.Windows.Forms.FormBorderStyle.FixedDialog
         Me.MaximizeBox = False
         Me.MinimizeBox = False
@@ -73,4 +85,5 @@ Partial Class Licencer
     Friend WithEvents Label1 As Label
     Friend WithEvents LicenceText As MaskedTextBox
     Friend WithEvents ActivateButton As Button
+    Friend WithEvents CloseButton As Button
 End Class
