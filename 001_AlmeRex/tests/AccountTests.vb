@@ -4,6 +4,7 @@ Imports System.Windows.Forms
 ''' The installer's account step against the query server replacement (SELLEDOR_QUERY_SERVER).
 ''' </summary>
 Public Class AccountTests
+    Inherits OnTestThread
 
     Private Shared Function Find(Of T As Control)(ByVal Root As Control) As List(Of T)
         Dim Found As New List(Of T)

@@ -22,3 +22,14 @@ Public Module Dialogs
         Return Seen
     End Function
 End Module
+
+''' <summary>
+''' xunit runs each test on some pool thread. Database.Retrieve waits for its BackgroundWorker,
+''' whose completion is posted to the synchronization context of the calling thread; giving each
+''' test a Windows Forms context of its own thread lets the program's DoEvents deliver it.
+''' </summary>
+Public MustInherit Class OnTestThread
+    Protected Sub New()
+        Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+    End Sub
+End Class

@@ -5,6 +5,7 @@ Imports SELLEDOR.GlobalDeclerations
 ''' The program's everyday jobs, run in this process against the query server replacement.
 ''' </summary>
 Public Class JobTests
+    Inherits OnTestThread
 
     Private Shared Sub NewAccount(ByVal Login As String)
         SELLEDOR.Database.Retrieve("dbo.CreateNewUser N'a@b.c',N'" & Login & "',N'parola',N'Deniz Ak',N'deniz',N'1','2011-01-01',601,N'MERKEZ',1,3,N'B'")

@@ -4,6 +4,7 @@ Imports System.Windows.Forms
 ''' Menu 16's dialog against the query server replacement, whose licence server always refuses.
 ''' </summary>
 Public Class LicenceTests
+    Inherits OnTestThread
 
     <Fact>
     Public Sub KeyIsRefusedWithTheServersTextAndTheUserStaysInDemo()

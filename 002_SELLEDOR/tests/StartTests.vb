@@ -6,6 +6,7 @@ Imports System.Windows.Forms
 ''' --install on this repository's 002_SELLEDOR folder.
 ''' </summary>
 Public Class StartTests
+    Inherits OnTestThread
     Private Shared ReadOnly Install As String = IO.Path.GetFullPath(IO.Path.Combine(AppContext.BaseDirectory, "../../../../")) & "/"
 
     <Fact>
