@@ -3,7 +3,6 @@
 ''' stand-in to the temp folder, starts it (it prints what it stands in for) and ends.
 ''' </summary>
 Public Class HandOverTests
-    Private Shared ReadOnly Repository As String = IO.Path.GetFullPath(IO.Path.Combine(AppContext.BaseDirectory, "../../../../../"))
 
     Private Shared Function RunProgram(Optional ByVal Server As String = Nothing) As String
         Dim Start As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppContext.BaseDirectory, "SELLEDOR.exe") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}

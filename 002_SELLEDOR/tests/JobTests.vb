@@ -11,6 +11,10 @@ Public Class JobTests
         SELLEDOR.Database.Retrieve("dbo.CreateNewUser N'a@b.c',N'" & Login & "',N'parola',N'Deniz Ak',N'deniz',N'1','2011-01-01',601,N'MERKEZ',1,3,N'B'")
     End Sub
 
+    Private Shared Function StageStates(ByVal Login As String) As Dictionary(Of String, String)
+        Return SELLEDOR.Database.Retrieve("dbo.GetUserProgress N'" & Login & "',N'parola'").Rows.Cast(Of Data.DataRow)().ToDictionary(Function(R) CStr(R(0)), Function(R) CStr(R(1)))
+    End Function
+
     <Fact>
     Public Sub LoginRefusesAWrongPasswordThenOpensTheMenu()
         Boot()
@@ -119,7 +123,7 @@ Public Class JobTests
         Steps.AddRange(ReadAndAnswer())
         Steps.Add((Function() GuiStages.Visible, Sub() App.ClickedKey = Keys.Escape))
         Run(Steps.ToArray())
-        Dim Progress = SELLEDOR.Database.Retrieve("dbo.GetUserProgress N'okuma1',N'parola'").Rows.Cast(Of Data.DataRow)().ToDictionary(Function(R) CStr(R(0)), Function(R) CStr(R(1)))
+        Dim Progress = StageStates("okuma1")
         Assert.StartsWith("COMPLETED", Progress("01-1"))
         Assert.Equal("ENABLED", Progress("01-2"))
     End Sub
@@ -175,7 +179,7 @@ Public Class JobTests
         Steps.Add((Function() GuiObjectPopReview.Visible AndAlso (Now - Answered).TotalSeconds > 12, Sub() App.ClickedKey = Keys.Enter))
         Steps.Add((Function() GuiStages.Visible, Sub() App.ClickedKey = Keys.Escape))
         Run(Steps.ToArray())
-        Dim Progress = SELLEDOR.Database.Retrieve("dbo.GetUserProgress N'nesne1',N'parola'").Rows.Cast(Of Data.DataRow)().ToDictionary(Function(R) CStr(R(0)), Function(R) CStr(R(1)))
+        Dim Progress = StageStates("nesne1")
         Assert.Equal("COMPLETED4", Progress("01-3"))
         Assert.Equal("ENABLED", Progress("01-4"))
     End Sub

@@ -7,7 +7,7 @@ Imports System.Windows.Forms
 ''' </summary>
 Public Class StartTests
     Inherits OnTestThread
-    Private Shared ReadOnly Install As String = IO.Path.GetFullPath(IO.Path.Combine(AppContext.BaseDirectory, "../../../../")) & "/"
+    Private Shared ReadOnly Install As String = Repository & "002_SELLEDOR/"
 
     <Fact>
     Public Sub RightSizedResSetGoesOnToLoading()
