@@ -988,7 +988,7 @@ Public Class ZsButton
         Dim TempRegion As Region = Nothing
         Dim ReturnValue As Boolean = False
         If ButtonRegion Is Nothing Then
-            TempRegion = New Region
+            TempRegion = New Region : TempRegion.MakeEmpty()
             TempRegion.Union(ButtonPath)
         Else
             TempRegion = ButtonRegion.Clone

@@ -7,11 +7,11 @@ Imports SELLEDOR.GlobalDeclerations
 Public Class JobTests
     Inherits OnTestThread
 
-    Private Shared Sub NewAccount(ByVal Login As String)
+    Friend Shared Sub NewAccount(ByVal Login As String)
         SELLEDOR.Database.Retrieve("dbo.CreateNewUser N'a@b.c',N'" & Login & "',N'parola',N'Deniz Ak',N'deniz',N'1','2011-01-01',601,N'MERKEZ',1,3,N'B'")
     End Sub
 
-    Private Shared Function StageStates(ByVal Login As String) As Dictionary(Of String, String)
+    Friend Shared Function StageStates(ByVal Login As String) As Dictionary(Of String, String)
         Return SELLEDOR.Database.Retrieve("dbo.GetUserProgress N'" & Login & "',N'parola'").Rows.Cast(Of Data.DataRow)().ToDictionary(Function(R) CStr(R(0)), Function(R) CStr(R(1)))
     End Function
 
