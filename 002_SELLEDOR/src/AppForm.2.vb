@@ -254,6 +254,12 @@ Partial Public Class AppForm
         ClickedKey = e.KeyCode
     End Sub
 
+    ' Mono keeps the focus on a text box hidden with its screen, so the form's own key event does
+    ' not come; the key still reaches the form through KeyPreview, and the hidden box must not get it.
+    Private Sub HandleHiddenFocusKeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles Me.KeyDown
+        If ActiveControl IsNot Nothing AndAlso Not ActiveControl.Visible Then ClickedKey = e.KeyCode : e.SuppressKeyPress = True
+    End Sub
+
     Private Sub ClickHandler(ByVal sender As Object, ByVal e As EventArgs) Handles Me.ClickRequest
 
         CursorHanded = False

@@ -22,7 +22,7 @@ Public Class StartTests
             Assert.True(Starter.Enabled)
             Starter.Enabled = False
         End Using
-        For Each Open As Form In Application.OpenForms.Cast(Of Form)().ToList()
+        For Each Open As Form In Application.OpenForms.Cast(Of Form)().Where(Function(F) F IsNot App).ToList()
             Open.Dispose()
         Next
     End Sub
