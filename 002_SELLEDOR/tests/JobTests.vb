@@ -34,6 +34,65 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub NewUserWizardChecksEachStepAndCreatesTheAccount()
+        Boot()
+        Run((Function() GuiLogin.Visible, Sub() Click("New user request")),
+            (Function() TxtUserPasswordC.Enabled, Sub()
+                                                 TxtMailAddress.Text = "deniz@okul.example"
+                                                 TxtUserName.Text = "sihirbaz1"
+                                                 ' The name is checked with the server when the box is left.
+                                                 App.UserExists(TxtUserName, EventArgs.Empty)
+                                                 TxtUserPassword.Text = "parola"
+                                                 TxtUserPasswordC.Text = "parol"
+                                             End Sub),
+            (Function() TxtUserPasswordC.Text = "parol", Sub()
+                                                             Assert.False(BtnNext1.Enabled)
+                                                             TxtUserPasswordC.Text = "parola"
+                                                         End Sub),
+            (Function() BtnNext1.Enabled, Sub() Click(BtnNext1)),
+            (Function() TxtNickName.Enabled, Sub()
+                                                 TxtFullName.Text = "Deniz Ak"
+                                                 TxtNickName.Text = "deniz"
+                                                 CmbGender.SelectedIndex = 0
+                                                 DtpBirthDay.Value = New Date(2011, 1, 1)
+                                             End Sub),
+            (Function() BtnNext2.Enabled AndAlso TxtNickName.Text = "deniz", Sub() Click(BtnNext2)),
+            (Function() TxtVillage.Enabled, Sub()
+                                                 ' Each choice fills the next list, as a choice made with the mouse does.
+                                                 CmbCountry.SelectedIndex = 0 : App.FillCities(CmbCountry, EventArgs.Empty)
+                                                 CmbCity.SelectedIndex = 0 : App.FillDistricts(CmbCity, EventArgs.Empty)
+                                                 CmbDistrict.SelectedIndex = 0
+                                                 TxtVillage.Text = "MERKEZ"
+                                             End Sub),
+            (Function() BtnNext3.Enabled AndAlso TxtVillage.Text = "MERKEZ", Sub() Click(BtnNext3)),
+            (Function() CmbIsStudent.Enabled, Sub() CmbIsStudent.SelectedIndex = CType(CmbIsStudent.DataSource, Data.DataTable).Rows.IndexOf(CType(CmbIsStudent.DataSource, Data.DataTable).Select("IsStudent = 'NO'")(0))),
+            (Function() BtnSave4.Enabled AndAlso CmbIsStudent.SelectedIndex > 0, Sub() Click(BtnSave4)),
+            (Function() GuiMsgBox.Visible, Sub() Click("MsgOk")))
+        Assert.True(GuiLogin.Visible)
+        Assert.Equal("SUCCESS", SELLEDOR.Database.Retrieve("dbo.DoLogin N'sihirbaz1',N'parola'").Rows(0)(0))
+    End Sub
+
+    <Fact>
+    Public Sub CancelFadesTheProgramOutThenEndsIt()
+        Boot()
+        ' The program ends with End, which would end the test run too; the test stands in for
+        ' that one handler and puts it back.
+        Dim Ending As Reflection.FieldInfo = GetType(SELLEDOR.AppForm).GetField("FadeOutCompletedEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        Dim EndApp As Object = Ending.GetValue(App)
+        Dim Ended As Boolean = False
+        Dim Instead As EventHandler = Sub(Sender, E) Ended = True
+        Ending.SetValue(App, [Delegate].CreateDelegate(Ending.FieldType, Instead.Target, Instead.Method))
+        Try
+            Run((Function() GuiLogin.Visible, Sub() Click("Login cancelled")))
+            Assert.True(Ended)
+            Assert.Equal(0.0, App.Opacity)
+        Finally
+            Ending.SetValue(App, EndApp)
+            App.Opacity = 1
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub ThirdWrongPasswordLocksTheLoginOut()
         Boot()
         NewAccount("giris2")
@@ -126,6 +185,28 @@ Public Class JobTests
         Dim Progress = StageStates("okuma1")
         Assert.StartsWith("COMPLETED", Progress("01-1"))
         Assert.Equal("ENABLED", Progress("01-2"))
+    End Sub
+
+    <Fact>
+    Public Sub WordPopStageShowsTheWordsAndSendsItsStars()
+        Boot()
+        NewAccount("kelime1")
+        For Each Done As String In {"01-1", "01-2", "01-3", "01-4"}
+            SELLEDOR.Database.Retrieve("dbo.SetUserStars N'kelime1',N'parola',N'" & Done & "',3")
+        Next
+        ' The words pop at the pace of the last reading: 6000 words a minute is 10 ms each.
+        SELLEDOR.Database.Retrieve("dbo.SubmitReadingPerformance N'kelime1',N'parola',N'01-1',1,6000,24000,10000,10,N''")
+        Dim Steps As New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
+            (Function() GuiLogin.Visible, Sub() LogIn("kelime1", "parola")),
+            (Function() GuiMenu.Visible, Sub() Click("Menu 1")),
+            (Function() GuiStages.Visible, Sub() Click("01-5"))}
+        ' The words pop by themselves; there is no reading to stop.
+        Steps.AddRange(ReadAndAnswer().Where(Function(S, i) i <> 1))
+        Steps.Add((Function() GuiStages.Visible, Sub() App.ClickedKey = Keys.Escape))
+        Run(Steps.ToArray())
+        Dim Progress = StageStates("kelime1")
+        Assert.StartsWith("COMPLETED", Progress("01-5"))
+        Assert.Equal("ENABLED", Progress("01-6"))
     End Sub
 
     <Fact>
