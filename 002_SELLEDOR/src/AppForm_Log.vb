@@ -2,12 +2,22 @@ Partial Public Class AppForm
     Inherits Form
 
     ''' <summary>
+    ''' Reads the story StoryID with the given scrambling as StartRead reads a stage's story, then
+    ''' shows again the form that asked for it (the story editor's preview).
+    ''' </summary>
+    Public Sub StartCustomRead(ByVal Stage As String, ByVal Scrambling As Graphic.TextScramble, ByVal StoryID As Long, ByVal Caller As Form)
+        Caller.Hide()
+        StartRead(Stage, StoryID, Scrambling)
+        Caller.Show()
+    End Sub
+
+    ''' <summary>
     ''' Runs the whole reading session inline: details, timed read, questions and animated review.
     ''' Each wait pumps messages with Application.DoEvents until a key, a click or a time span ends
     ''' it. Escape at any wait returns to the menu for "Seviye tespit", or to the stage list
     ''' otherwise.
     ''' </summary>
-    Private Sub StartRead(ByVal Stage As String)
+    Private Sub StartRead(ByVal Stage As String, Optional ByVal StoryID As Long = 0, Optional ByVal Scrambling As Graphic.TextScramble = Graphic.TextScramble.Plain)
         Dim ReadTextFont As String = "Calibri"
         Dim ReadTextSize As Single = 24
         Dim ReadTextBrush As New SolidBrush(Color.FromArgb(255, 255, 255))
@@ -71,9 +81,11 @@ Partial Public Class AppForm
                 End Select
         End Select
 
+        If StoryID > 0 Then 読みの部分 = Scrambling
+
         ' LoadStory comes first; every property read below belongs to the story it loads.
         With AppStory
-            .LoadStory(Stage)
+            .LoadStory(Stage, StoryID)
             'read story info
             GuiStoryInfo.ClearAdditions()
             ReadTextBounds = New Rectangle(125, 130, 1270, 50)

@@ -33,10 +33,11 @@ Public Class Story
 
     ''' <summary>
     ''' The result must have at least ten rows. Story fields come from row 0, and question i comes
-    ''' from columns 7 to 9 of row i. This function always returns True.
+    ''' from columns 7 to 9 of row i. An ID above 0 asks for that story, as the story editor does;
+    ''' otherwise the server chooses. This function always returns True.
     ''' </summary>
-    Public Function LoadStory(ByVal StageID As String) As Boolean
-        Dim Table As DataTable = Database.Retrieve(String.Format("dbo.GetStory N'{0}',N'{1}',N'{2}'", SelledorUsr.Replace("'", "''"), SelledorPwd.Replace("'", "''"), AppLang.Replace("'", "''")), Nothing)
+    Public Function LoadStory(ByVal StageID As String, Optional ByVal ID As Long = 0) As Boolean
+        Dim Table As DataTable = Database.Retrieve(String.Format("dbo.GetStory N'{0}',N'{1}',N'{2}'", SelledorUsr.Replace("'", "''"), SelledorPwd.Replace("'", "''"), AppLang.Replace("'", "''")) & If(ID > 0, "," & ID, ""), Nothing)
         StoryStage = StageID
         With Table.Rows(0)
             StoryID = .Item(0)

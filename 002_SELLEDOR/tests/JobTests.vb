@@ -138,7 +138,7 @@ Public Class JobTests
     ''' Reads the story on the info screen: starts, waits past the 3 s minimum, stops, answers every
     ''' question rightly and commits; a key closes the review once its stars have shown.
     ''' </summary>
-    Private Shared Function ReadAndAnswer() As (Ready As Func(Of Boolean), Act As Action)()
+    Friend Shared Function ReadAndAnswer() As (Ready As Func(Of Boolean), Act As Action)()
         Dim Started As Date = Date.MaxValue
         Return {(Function() GuiStoryInfo.Visible, Sub()
                                                       Started = Now
