@@ -2,11 +2,17 @@
  * Silent stand-in for winmm.dll, the Windows multimedia library, which cannot be had here.
  * Mono loads it for "winmm.dll" as libwinmm.so from LD_LIBRARY_PATH. It answers the MCI string
  * commands that Sound.vb sends (open "file" alias A, setaudio A volume to N, play A [repeat],
- * stop A, close A) as a device would, and plays nothing.
+ * stop A, close A) as a device would, and plays nothing. NAudio's WaveOut gets one silent output
+ * device: what is written to it is counted, and its position moves on in real time up to the end
+ * of what was written, as a device playing it would. No buffer is ever reported done (NAudio
+ * waits for a window message, which a library cannot post to Mono's windows).
  */
+#include <stdint.h>
 #include <stdio.h>
+#include <stdlib.h>
 #include <string.h>
 #include <strings.h>
+#include <time.h>
 #include <unistd.h>
 
 #define MCIERR_INVALID_DEVICE_NAME 263
@@ -48,3 +54,60 @@ int mciSendStringA(const char *command, char *answer, unsigned int answer_length
         return MCIERR_UNRECOGNIZED_COMMAND;
     return 0;
 }
+
+typedef struct { uint16_t tag, channels; uint32_t rate, bytes_per_second; uint16_t align, bits; } WaveFormat;
+typedef struct { char *data; uint32_t length, recorded; uintptr_t user; uint32_t flags, loops; void *next; uintptr_t reserved; } WaveHeader;
+typedef struct { uint32_t type, value, rest; } MmTime;
+typedef struct { double bytes_per_ms, since; uint64_t written, played; int paused; } Device;
+
+#define WHDR_DONE 1
+#define WHDR_PREPARED 2
+#define WHDR_INQUEUE 16
+#define TIME_BYTES 4
+
+static double now_ms(void)
+{
+    struct timespec t;
+    clock_gettime(CLOCK_MONOTONIC, &t);
+    return t.tv_sec * 1000.0 + t.tv_nsec / 1e6;
+}
+
+/* Plays on from the last call: the time since then, never past what was written. */
+static void advance(Device *d)
+{
+    double now = now_ms();
+    if (!d->paused) {
+        uint64_t played = d->played + (uint64_t)((now - d->since) * d->bytes_per_ms);
+        d->played = played < d->written ? played : d->written;
+    }
+    d->since = now;
+}
+
+int waveOutOpen(Device **out, uintptr_t device, const WaveFormat *format, uintptr_t callback, uintptr_t instance, uint32_t flags)
+{
+    Device *d = calloc(1, sizeof *d);
+    d->bytes_per_ms = format->bytes_per_second / 1000.0;
+    d->since = now_ms();
+    *out = d;
+    return 0;
+}
+int waveOutPrepareHeader(Device *d, WaveHeader *h, uint32_t size) { h->flags |= WHDR_PREPARED; return 0; }
+int waveOutUnprepareHeader(Device *d, WaveHeader *h, uint32_t size) { h->flags &= ~WHDR_PREPARED; return 0; }
+int waveOutWrite(Device *d, WaveHeader *h, uint32_t size)
+{
+    advance(d);
+    d->written += h->length;
+    h->flags = (h->flags & ~WHDR_DONE) | WHDR_INQUEUE;
+    return 0;
+}
+int waveOutPause(Device *d) { advance(d); d->paused = 1; return 0; }
+int waveOutRestart(Device *d) { advance(d); d->paused = 0; return 0; }
+int waveOutReset(Device *d) { d->written = d->played = 0; d->since = now_ms(); return 0; }
+int waveOutGetPosition(Device *d, MmTime *t, uint32_t size)
+{
+    advance(d);
+    t->type = TIME_BYTES;
+    t->value = (uint32_t)d->played;
+    return 0;
+}
+int waveOutClose(Device *d) { free(d); return 0; }
