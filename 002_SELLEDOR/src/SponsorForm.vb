@@ -27,7 +27,19 @@ Public Class SponsorForm
         PreviewKeyed = True
     End Sub
 
+    ''' <summary>
+    ''' Plays the video full-screen in a Windows Media Player control and returns when it has
+    ''' ended.
+    ''' </summary>
     Public Function PlayVideo(ByVal FileName As String) As Boolean
-        Return False
+        Dim Player As New AxWMPLib.AxWindowsMediaPlayer With {.Dock = DockStyle.Fill}
+        Controls.Add(Player)
+        Player.URL = FileName
+        Do While Player.playState = WMPLib.WMPPlayState.wmppsPlaying
+            Application.DoEvents()
+        Loop
+        Controls.Remove(Player)
+        Player.Dispose()
+        Return True
     End Function
 End Class

@@ -328,6 +328,11 @@ Module QueryServer
         For Each FilePath As String In IO.Directory.GetFiles(IO.Path.Combine(ReleasePath, "res"), "*", IO.SearchOption.AllDirectories).OrderBy(Function(f) f, StringComparer.Ordinal)
             Rows.Add({CStr(Rows.Count + 1), "0", IO.Path.GetRelativePath(ReleasePath, FilePath).Replace("/", "\"), CStr(New IO.FileInfo(FilePath).Length)})
         Next
+        ' Each sponsor's files (seed.txt #sponsorfiles: sponsor id, path) are files of the release too.
+        For Each Sponsor As String() In T("sponsorfiles")
+            Dim FilePath As String = IO.Path.Combine(ReleasePath, Sponsor(1).Replace("\", "/"))
+            If IO.File.Exists(FilePath) Then Rows.Add({CStr(Rows.Count + 1), Sponsor(0), Sponsor(1), CStr(New IO.FileInfo(FilePath).Length)})
+        Next
         Return Rows
     End Function
 
