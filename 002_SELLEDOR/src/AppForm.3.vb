@@ -217,7 +217,7 @@ Partial Public Class AppForm
 
                 Dim SPID As Long = tmp.Rows(0)(1)
 
-                If SponsorBitmap IsNot Nothing Then SponsorBitmap.Dispose()
+                If SponsorBitmap IsNot Nothing Then SponsorBitmap.Dispose() : SponsorBitmap = Nothing
 
                 If SPID <> 0 Then
                     Call ShowSponsor(SPID)
