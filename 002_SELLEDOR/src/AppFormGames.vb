@@ -257,6 +257,8 @@ Partial Public Class AppForm
             If ClickedKey = Keys.F1 Or KeyName = "helpkey" Then
                 GameStat.PauseTimer()
                 GameGui.Enabled = False
+                ' The legends point at the boards; a goal panel covers them.
+                GameStat.Visible = HelpTitle = ""
                 Help.ClearAdditions()
                 If HelpTitle <> "" Then Help.AddText(HelpTitle, "Calibri", 32, Brushes.Black, New Rectangle(270, 80, 0, 70))
                 Help.AddText(HelpText, "Calibri", 16, Brushes.Black, If(HelpTitle <> "", New Rectangle(355, 265, 1300, 550), New Rectangle(240, 60, 960, 960)), True, True)
@@ -266,6 +268,7 @@ Partial Public Class AppForm
                     Application.DoEvents()
                 Loop
                 Help.Visible = False : Help.Enabled = False
+                GameStat.Visible = True
                 GameGui.Enabled = True : Invalidate()
                 GameStat.ResumeTimer()
                 ClickedZsButton = Nothing : ClickedKey = Keys.None
