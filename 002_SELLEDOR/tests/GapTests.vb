@@ -17,12 +17,19 @@ Public Class GapTests
             Next
             Sheet.Save(Root & "res/flipping.zsi", Imaging.ImageFormat.Png)
         End Using
+        ' The program running in this test process keeps its own root and scale.
+        Dim Running As (Root As String, Scale As SizeF) = (SELLEDOR.GlobalDeclerations.AppRoot, SELLEDOR.GlobalDeclerations.AppScale)
         SELLEDOR.GlobalDeclerations.AppRoot = Root
         SELLEDOR.GlobalDeclerations.AppScale = New SizeF(0.5F, 0.5F)
         Dim Numbers As New SELLEDOR.FlippingNumbers
-        Numbers.InitNumbers()
         Dim FlipSet As New SELLEDOR.FlipBitmapset
-        Numbers.Generate(FlipSet, New SizeF(36, 50))
+        Try
+            Numbers.InitNumbers()
+            Numbers.Generate(FlipSet, New SizeF(36, 50))
+        Finally
+            SELLEDOR.GlobalDeclerations.AppRoot = Running.Root
+            SELLEDOR.GlobalDeclerations.AppScale = Running.Scale
+        End Try
 
         Assert.Equal(New Size(18, 25), FlipSet.CharCase.Size)
         Assert.Equal(Color.FromArgb(255, 0, 0, 0), FlipSet.CharCase.GetPixel(9, 5))
