@@ -102,7 +102,7 @@ Partial Public Class AppForm
     ''' one left, shown at the left, is the one to catch.
     ''' </summary>
     Private Sub RunCatchNumbers(ByVal GameStage As String)
-        Dim Level As Integer, Caught As Date, Pick As ZsButton, Moved As Date = Now
+        Dim Level As Integer, Moved As Date = Now
         Dim Area As New Rectangle(220 * AppScale.Width, 40 * AppScale.Height, 1000 * AppScale.Width, 1000 * AppScale.Height)
         Dim Float As Action = Sub()
                                   If (Now - Moved).TotalMilliseconds < 30 Then Return
@@ -131,21 +131,11 @@ Partial Public Class AppForm
                 Next
                 BtnFlyingObjects(Cell).FloatingDirection = New Point((Level + 1) * If(AppRnd.Next(2) = 0, -1, 1), (Level + 1) * If(AppRnd.Next(2) = 0, -1, 1))
             Next
-            Caught = Now
-            Do While GameStat.LevelProgress < Level + 4 AndAlso GameStat.Lives > 0
-                GameTarget = GameCells.Where(Function(N) N > 0).Min()
-                ShowGameCell(BtnFlyingObjects(0), -1, GameTarget.ToString())
-                BtnFlyingObjects(0).MoveSprite(New Point(40, 490)) : BtnFlyingObjects(0).Enabled = False
-                Pick = WaitGamePick(GuiCatchNumbersGame, GuiCatchNumbersHelp, "", TrText(374), Float)
-                If Pick Is Nothing Then Exit For
-                Dim Cell As Integer = CInt(Mid(Pick.Name, 13))
-                If GameCells(Cell) = GameTarget Then
-                    GameRight(Caught, Level) : Caught = Now
-                    GameCells(Cell) = -1 : Pick.Visible = False : Invalidate(Pick.Bounds)
-                Else
-                    GameWrong(Level)
-                End If
-            Loop
+            Dim ShowTarget As Action = Sub()
+                                           ShowGameCell(BtnFlyingObjects(0), -1, GameTarget.ToString())
+                                           BtnFlyingObjects(0).MoveSprite(New Point(40, 490)) : BtnFlyingObjects(0).Enabled = False
+                                       End Sub
+            If Not PickSmallest(BtnFlyingObjects, GuiCatchNumbersGame, GuiCatchNumbersHelp, "", TrText(374), Level + 4, Level, Float, ShowTarget) Then Exit For
             If GameStat.Lives = 0 Then Exit For
             If Level < 10 Then GameStat.AddLive()
         Next
@@ -159,7 +149,7 @@ Partial Public Class AppForm
     ''' from the smallest up.
     ''' </summary>
     Private Sub RunNumberSquare(ByVal GameStage As String)
-        Dim Level As Integer, Picked As Date, Pick As ZsButton
+        Dim Level As Integer
         OpenGame(GuiNumberSquareGame, 484, GameStage)
         BtnFindObjects(0).Visible = False
         For Level = 1 To 10
@@ -170,19 +160,7 @@ Partial Public Class AppForm
                 GameCells(Cell) = If(Cell <= Count, Dealt(Cell - 1), -1)
                 ShowGameCell(BtnFindObjects(Cell), -1, If(GameCells(Cell) < 0, "", GameCells(Cell).ToString()))
             Next
-            Picked = Now
-            Do While GameStat.LevelProgress < Count AndAlso GameStat.Lives > 0
-                GameTarget = GameCells.Where(Function(N) N > 0).Min()
-                Pick = WaitGamePick(GuiNumberSquareGame, GuiGameInfo, TrText(376), TrText(377))
-                If Pick Is Nothing Then Exit For
-                Dim Cell As Integer = CInt(Mid(Pick.Name, 11))
-                If GameCells(Cell) = GameTarget Then
-                    GameRight(Picked, Level) : Picked = Now
-                    GameCells(Cell) = -1 : Pick.Visible = False : Invalidate(Pick.Bounds)
-                Else
-                    GameWrong(Level)
-                End If
-            Loop
+            If Not PickSmallest(BtnFindObjects, GuiNumberSquareGame, GuiGameInfo, TrText(376), TrText(377), Count, Level) Then Exit For
             If GameStat.Lives = 0 Then Exit For
             If Level < 10 Then GameStat.AddLive()
         Next
@@ -278,6 +256,30 @@ Partial Public Class AppForm
             End If
         Loop Until ClickedZsButton IsNot Nothing
         WaitGamePick = ClickedZsButton : ClickedZsButton = Nothing
+    End Function
+
+    ''' <summary>
+    ''' Catch numbers and Number square: the numbers shown in Cells are picked from the smallest up
+    ''' until Count are taken or the lives run out; a right pick takes its cell away. ShowTarget,
+    ''' when given, runs as each new smallest becomes the target. False when the player leaves.
+    ''' </summary>
+    Private Function PickSmallest(ByVal Cells() As ZsButton, ByVal GameGui As Gui, ByVal Help As Gui, ByVal HelpTitle As String, ByVal HelpText As String,
+                                  ByVal Count As Integer, ByVal Level As Integer, Optional ByVal Mover As Action = Nothing, Optional ByVal ShowTarget As Action = Nothing) As Boolean
+        Dim Picked As Date = Now
+        Do While GameStat.LevelProgress < Count AndAlso GameStat.Lives > 0
+            GameTarget = GameCells.Where(Function(N) N > 0).Min()
+            If ShowTarget IsNot Nothing Then ShowTarget()
+            Dim Pick As ZsButton = WaitGamePick(GameGui, Help, HelpTitle, HelpText, Mover)
+            If Pick Is Nothing Then Return False
+            Dim Cell As Integer = Array.IndexOf(Cells, Pick)
+            If GameCells(Cell) = GameTarget Then
+                GameRight(Picked, Level) : Picked = Now
+                GameCells(Cell) = -1 : Pick.Visible = False : Invalidate(Pick.Bounds)
+            Else
+                GameWrong(Level)
+            End If
+        Loop
+        Return True
     End Function
 
     ''' <summary>
