@@ -31,20 +31,16 @@ Public Class AccountTests
     <Fact>
     Public Sub CreatesAnAccountThenRefusesTheSameLogin()
         Dim Login As String = "ali" & Guid.NewGuid().ToString("N").Substring(0, 8)
-        Using Host As New Form With {.Size = New Drawing.Size(900, 500)}
-            Host.Show()
-            FillNewUser(Host, Login)
-            Dim Save As Button = Find(Of Button)(Host).First(Function(b) b.Text = "Kaydet")
-            Assert.Equal({"Kullanıcı kaydı başarılı"}, Captions(Sub() Save.PerformClick()))
-            Assert.False(Save.Enabled)
-        End Using
-        Using Host As New Form With {.Size = New Drawing.Size(900, 500)}
-            Host.Show()
-            FillNewUser(Host, Login)
-            Dim Save As Button = Find(Of Button)(Host).First(Function(b) b.Text = "Kaydet")
-            Assert.Equal({"Kullanıcı kaydı oluşturulamadı"}, Captions(Sub() Save.PerformClick()))
-            Assert.True(Save.Enabled)
-        End Using
+        ' The first save creates the account and is left off; the second, of the same login, is refused.
+        For Each Attempt In {(Shown:="Kullanıcı kaydı başarılı", SaveLeftOn:=False), (Shown:="Kullanıcı kaydı oluşturulamadı", SaveLeftOn:=True)}
+            Using Host As New Form With {.Size = New Drawing.Size(900, 500)}
+                Host.Show()
+                FillNewUser(Host, Login)
+                Dim Save As Button = Find(Of Button)(Host).First(Function(b) b.Text = "Kaydet")
+                Assert.Equal({Attempt.Shown}, Captions(Sub() Save.PerformClick()))
+                Assert.Equal(Attempt.SaveLeftOn, Save.Enabled)
+            End Using
+        Next
     End Sub
 
     <Fact>

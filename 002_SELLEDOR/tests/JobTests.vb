@@ -135,6 +135,16 @@ Public Class JobTests
     End Sub
 
     ''' <summary>
+    ''' Steps that log in and open a stage from the stages map.
+    ''' </summary>
+    Private Shared Function OpenStage(ByVal User As String, ByVal Stage As String) As List(Of (Ready As Func(Of Boolean), Act As Action))
+        Return New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
+            (Function() GuiLogin.Visible, Sub() LogIn(User, "parola")),
+            (Function() GuiMenu.Visible, Sub() Click("Menu 1")),
+            (Function() GuiStages.Visible, Sub() Click(Stage))}
+    End Function
+
+    ''' <summary>
     ''' Reads the story on the info screen: starts, waits past the 3 s minimum, stops, answers every
     ''' question rightly and commits; a key closes the review once its stars have shown.
     ''' </summary>
@@ -175,10 +185,7 @@ Public Class JobTests
     Public Sub StageReadingSendsItsStarsAndOpensTheNextStage()
         Boot()
         NewAccount("okuma1")
-        Dim Steps As New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
-            (Function() GuiLogin.Visible, Sub() LogIn("okuma1", "parola")),
-            (Function() GuiMenu.Visible, Sub() Click("Menu 1")),
-            (Function() GuiStages.Visible, Sub() Click("01-1"))}
+        Dim Steps = OpenStage("okuma1", "01-1")
         Steps.AddRange(ReadAndAnswer())
         Steps.Add((Function() GuiStages.Visible, Sub() App.ClickedKey = Keys.Escape))
         Run(Steps.ToArray())
@@ -196,10 +203,7 @@ Public Class JobTests
         Next
         ' The words pop at the pace of the last reading: 6000 words a minute is 10 ms each.
         SELLEDOR.Database.Retrieve("dbo.SubmitReadingPerformance N'kelime1',N'parola',N'01-1',1,6000,24000,10000,10,N''")
-        Dim Steps As New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
-            (Function() GuiLogin.Visible, Sub() LogIn("kelime1", "parola")),
-            (Function() GuiMenu.Visible, Sub() Click("Menu 1")),
-            (Function() GuiStages.Visible, Sub() Click("01-5"))}
+        Dim Steps = OpenStage("kelime1", "01-5")
         ' The words pop by themselves; there is no reading to stop.
         Steps.AddRange(ReadAndAnswer().Where(Function(S, i) i <> 1))
         Steps.Add((Function() GuiStages.Visible, Sub() App.ClickedKey = Keys.Escape))
@@ -239,16 +243,14 @@ Public Class JobTests
         Dim Answered As Date = Date.MaxValue
         Dim Wrong As SELLEDOR.ZsButton = Nothing
         Dim RightButton = Function(Round As Integer) BtnObjectPopQuestions.First(Function(B) B.TextValue = AppPOExc.ExcAnswer(Round).ToString())
-        Dim Steps As New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
-            (Function() GuiLogin.Visible, Sub() LogIn("nesne1", "parola")),
-            (Function() GuiMenu.Visible, Sub() Click("Menu 1")),
-            (Function() GuiStages.Visible, Sub() Click("01-3")),
+        Dim Steps = OpenStage("nesne1", "01-3")
+        Steps.AddRange({
             (Function() GuiObjectPopInfo.Visible, Sub() App.ClickedKey = Keys.Enter),
             (Function() GuiObjectPopQuestion.Visible, Sub()
                                                           Wrong = BtnObjectPopQuestions.First(Function(B) B IsNot RightButton(0))
                                                           Click(Wrong)
                                                       End Sub),
-            (Function() Not Wrong.Enabled AndAlso Field("ClickedZsButton") Is Nothing, Sub() Click(RightButton(0)))}
+            (Function() Not Wrong.Enabled AndAlso Field("ClickedZsButton") Is Nothing, Sub() Click(RightButton(0)))})
         For Round As Integer = 1 To 3
             Dim This As Integer = Round
             Steps.Add((Function() GuiObjectPopInfo.Visible, Sub() App.ClickedKey = Keys.Enter))
