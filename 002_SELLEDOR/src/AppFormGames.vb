@@ -33,7 +33,7 @@ Partial Public Class AppForm
                 Do
                     Pick = WaitGamePick(GuiFindObjectsGame, GuiFindObjectHelp, "", TrText(363))
                     If Pick Is Nothing Then Exit For
-                    If GameCells(CInt(Mid(Pick.Name, 11))) = GameTarget Then
+                    If GameCells(Array.IndexOf(BtnFindObjects, Pick)) = GameTarget Then
                         GameRight(Shown, Level)
                         Exit Do
                     End If
@@ -75,7 +75,7 @@ Partial Public Class AppForm
                 Pick.Flip()
                 If First Is Nothing Then
                     First = Pick : Opened = Now
-                ElseIf GameCells(CInt(Mid(Pick.Name, 12))) = GameCells(CInt(Mid(First.Name, 12))) Then
+                ElseIf GameCells(Array.IndexOf(BtnMatchObjects, Pick)) = GameCells(Array.IndexOf(BtnMatchObjects, First)) Then
                     GameRight(Opened, Level)
                     First.Visible = False : Pick.Visible = False
                     Invalidate(First.Bounds) : Invalidate(Pick.Bounds)
