@@ -4,8 +4,8 @@ Imports SELLEDOR.GlobalDeclerations
 ''' <summary>
 ''' A sponsored login shows the sponsor's slides before the menu: a slide named with "Wnn" stays nn
 ''' seconds (five at least), a "_mesaj" slide waits for a key, and the sponsor's video plays on
-''' the media player to its end. The sponsor's files are listed as ResourceList lists them, from
-''' the test's own folder in place of the release's.
+''' the media player to its end. The seed's sponsor 1 has a logo, a W06 slide, a message slide and
+''' a video in res\sponsor\.
 ''' </summary>
 Public Class SponsorTests
     Inherits OnTestThread
@@ -13,15 +13,9 @@ Public Class SponsorTests
     <Fact>
     Public Sub SlidesKeepTheirTimeWaitForAKeyOnTheMessageAndPlayTheVideo()
         Boot()
-        Dim Release As Data.DataTable = FileList
-        FileList = Release.Clone()
-        For Each Name As String In {"0_logo.png", "1_acilisW06.png", "2_mesaj.png", "3_video.avi"}
-            FileList.Rows.Add("0", "1", "tests\sponsor\" & Name, "0")
-        Next
         Dim Show = Function() Application.OpenForms.OfType(Of SELLEDOR.SponsorForm)().FirstOrDefault()
         Dim Opened As Date, Message As Drawing.Image = Nothing, Keyed As Date
-        Try
-            Run((Function() GuiLogin.Visible, Sub() LogIn("sponsorlu", "parola")),
+        Run((Function() GuiLogin.Visible, Sub() LogIn("sponsorlu", "parola")),
                 (Function() Show() IsNot Nothing AndAlso Show().Opacity = 1, Sub() Opened = Now),
                 (Function() Not Show().PreviewKeyed, Sub()
                                                          Assert.True((Now - Opened).TotalSeconds >= 6)
@@ -34,10 +28,7 @@ Public Class SponsorTests
                                          End Sub),
                 (Function() Show().Controls.Count > 0, Sub() Assert.Equal(3, CInt(CObj(Show().Controls(0)).playState))),
                 (Function() Show() Is Nothing AndAlso GuiMenu.Visible, Sub() Return))
-            Assert.NotNull(Field("SponsorBitmap"))
-        Finally
-            FileList = Release
-        End Try
+        Assert.NotNull(Field("SponsorBitmap"))
     End Sub
 
 End Class

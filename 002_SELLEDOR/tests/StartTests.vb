@@ -15,8 +15,8 @@ Public Class StartTests
         Using Start As New SELLEDOR.StartUpForm
             Start.Show()
             Assert.Equal(Install, SELLEDOR.GlobalDeclerations.AppRoot)
-            ' The 98 res files, then three of them again for the seed's sponsor.
-            Assert.Equal(101, SELLEDOR.GlobalDeclerations.FileList.Rows.Count)
+            ' The 98 res files and the seed's sponsor's four.
+            Assert.Equal(102, SELLEDOR.GlobalDeclerations.FileList.Rows.Count)
             Assert.Equal(5000, SELLEDOR.GlobalDeclerations.FixedComboTimeout)
             ' Loading starts on the Starter's first tick; it is stopped here.
             Dim Starter As Timer = CType(GetType(SELLEDOR.StartUpForm).GetProperty("Starter", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Start), Timer)

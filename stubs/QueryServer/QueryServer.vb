@@ -320,18 +320,17 @@ Module QueryServer
 
     ''' <summary>
     ''' The res files of the release (the folder given with --release, which holds res\ as the
-    ''' installer ships it) as they are on disk, with backslashes as the program writes its paths.
+    ''' installer ships it, and the sponsors' files in res\sponsor\, which the downloader brings)
+    ''' as they are on disk, with backslashes as the program writes its paths.
     ''' </summary>
     Function ResourceList() As List(Of String())
         Dim Rows As New List(Of String())
         If ReleasePath = "" OrElse Not IO.Directory.Exists(IO.Path.Combine(ReleasePath, "res")) Then Return Rows
+        ' A sponsor's files (seed.txt #sponsorfiles: sponsor id, path) carry that sponsor's id, the others 0.
+        Dim Sponsors As Dictionary(Of String, String) = T("sponsorfiles").ToDictionary(Function(r) r(1), Function(r) r(0))
         For Each FilePath As String In IO.Directory.GetFiles(IO.Path.Combine(ReleasePath, "res"), "*", IO.SearchOption.AllDirectories).OrderBy(Function(f) f, StringComparer.Ordinal)
-            Rows.Add({CStr(Rows.Count + 1), "0", IO.Path.GetRelativePath(ReleasePath, FilePath).Replace("/", "\"), CStr(New IO.FileInfo(FilePath).Length)})
-        Next
-        ' Each sponsor's files (seed.txt #sponsorfiles: sponsor id, path) are files of the release too.
-        For Each Sponsor As String() In T("sponsorfiles")
-            Dim FilePath As String = IO.Path.Combine(ReleasePath, Sponsor(1).Replace("\", "/"))
-            If IO.File.Exists(FilePath) Then Rows.Add({CStr(Rows.Count + 1), Sponsor(0), Sponsor(1), CStr(New IO.FileInfo(FilePath).Length)})
+            Dim Path As String = IO.Path.GetRelativePath(ReleasePath, FilePath).Replace("/", "\")
+            Rows.Add({CStr(Rows.Count + 1), If(Sponsors.ContainsKey(Path), Sponsors(Path), "0"), Path, CStr(New IO.FileInfo(FilePath).Length)})
         Next
         Return Rows
     End Function
