@@ -22,10 +22,7 @@ Partial Public Class AppForm
             Do While GameStat.LevelProgress < Level * Level AndAlso GameStat.Lives > 0
                 ' The cells get different objects, one of them the target shown at the left.
                 Dim Dealt As List(Of Integer) = Enumerable.Range(0, 500).OrderBy(Function(o) AppRnd.Next()).Take(Side * Side).ToList()
-                For Cell As Integer = 1 To 100
-                    GameCells(Cell) = If(Cell <= Dealt.Count, Dealt(Cell - 1), -1)
-                    ShowGameCell(BtnFindObjects(Cell), GameCells(Cell), "")
-                Next
+                LayGameCells(BtnFindObjects, Dealt, False)
                 GameTarget = Dealt(AppRnd.Next(Dealt.Count))
                 ShowGameCell(BtnFindObjects(0), GameTarget, "")
                 BtnFindObjects(0).Enabled = False
@@ -61,10 +58,9 @@ Partial Public Class AppForm
             Dim Pairs As List(Of Integer) = Enumerable.Range(0, 500).OrderBy(Function(o) AppRnd.Next()).Take(Cards / 2).ToList()
             Dim Dealt As List(Of Integer) = Pairs.Concat(Pairs).OrderBy(Function(o) AppRnd.Next()).ToList()
             For Cell As Integer = 1 To 100
-                GameCells(Cell) = If(Cell <= Cards, Dealt(Cell - 1), -1)
                 BtnMatchObjects(Cell).IsFlipped = False : BtnMatchObjects(Cell).IsFlagged = False
-                ShowGameCell(BtnMatchObjects(Cell), GameCells(Cell), "")
             Next
+            LayGameCells(BtnMatchObjects, Dealt, False)
             First = Nothing
             Do While GameStat.LevelProgress < Cards / 2 AndAlso GameStat.Lives > 0
                 Pick = WaitGamePick(GuiMatchObjectsGame, GuiMatchObjectHelp, "", TrText(370))
@@ -156,10 +152,7 @@ Partial Public Class AppForm
             Dim Count As Integer = Math.Min(10, Level + 1) ^ 2
             GameStat.SetLevel(Level) : GameStat.InitLevelProgress(New Point(1580, 270), Count)
             Dim Dealt As List(Of Integer) = Enumerable.Range(1, Count * 3).OrderBy(Function(o) AppRnd.Next()).Take(Count).ToList()
-            For Cell As Integer = 1 To 100
-                GameCells(Cell) = If(Cell <= Count, Dealt(Cell - 1), -1)
-                ShowGameCell(BtnFindObjects(Cell), -1, If(GameCells(Cell) < 0, "", GameCells(Cell).ToString()))
-            Next
+            LayGameCells(BtnFindObjects, Dealt, True)
             If Not PickSmallest(BtnFindObjects, GuiNumberSquareGame, GuiGameInfo, TrText(376), TrText(377), Count, Level) Then Exit For
             If GameStat.Lives = 0 Then Exit For
             If Level < 10 Then GameStat.AddLive()
@@ -210,6 +203,17 @@ Partial Public Class AppForm
             .TimerVisible = Shown : .TimerMaxVisible = Shown : .TimerMinVisible = Shown : .TimerAvgVisible = Shown : .TimerLastVisible = Shown
             .ComboVisible = Shown : .ComboFailVisible = Shown : .ComboMaxVisible = Shown : .ComboLastVisible = Shown : .ComboCountVisible = Shown
         End With
+    End Sub
+
+    ''' <summary>
+    ''' Lays the dealt objects (or numbers, AsNumbers) on the board's first cells in their order;
+    ''' the other cells are empty (-1) and hidden.
+    ''' </summary>
+    Private Sub LayGameCells(ByVal Board() As ZsButton, ByVal Dealt As List(Of Integer), ByVal AsNumbers As Boolean)
+        For Cell As Integer = 1 To 100
+            GameCells(Cell) = If(Cell <= Dealt.Count, Dealt(Cell - 1), -1)
+            ShowGameCell(Board(Cell), If(AsNumbers, -1, GameCells(Cell)), If(AsNumbers And GameCells(Cell) >= 0, GameCells(Cell).ToString(), ""))
+        Next
     End Sub
 
     ''' <summary>
