@@ -135,13 +135,20 @@ Public Class JobTests
     End Sub
 
     ''' <summary>
-    ''' Steps that log in and open a stage from the stages map.
+    ''' Logs in, opens a stage from the stages map, runs its steps and leaves the map once it is back;
+    ''' the next stage must then be open. Returns the stage's own state.
     ''' </summary>
-    Private Shared Function OpenStage(ByVal User As String, ByVal Stage As String) As List(Of (Ready As Func(Of Boolean), Act As Action))
-        Return New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
+    Private Shared Function PlayStage(ByVal User As String, ByVal Stage As String, ByVal NextStage As String, ByVal StageSteps As IEnumerable(Of (Ready As Func(Of Boolean), Act As Action))) As String
+        Dim Steps As New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
             (Function() GuiLogin.Visible, Sub() LogIn(User, "parola")),
             (Function() GuiMenu.Visible, Sub() Click("Menu 1")),
             (Function() GuiStages.Visible, Sub() Click(Stage))}
+        Steps.AddRange(StageSteps)
+        Steps.Add((Function() GuiStages.Visible, Sub() App.ClickedKey = Keys.Escape))
+        Run(Steps.ToArray())
+        Dim Progress = StageStates(User)
+        Assert.Equal("ENABLED", Progress(NextStage))
+        Return Progress(Stage)
     End Function
 
     ''' <summary>
@@ -185,13 +192,7 @@ Public Class JobTests
     Public Sub StageReadingSendsItsStarsAndOpensTheNextStage()
         Boot()
         NewAccount("okuma1")
-        Dim Steps = OpenStage("okuma1", "01-1")
-        Steps.AddRange(ReadAndAnswer())
-        Steps.Add((Function() GuiStages.Visible, Sub() App.ClickedKey = Keys.Escape))
-        Run(Steps.ToArray())
-        Dim Progress = StageStates("okuma1")
-        Assert.StartsWith("COMPLETED", Progress("01-1"))
-        Assert.Equal("ENABLED", Progress("01-2"))
+        Assert.StartsWith("COMPLETED", PlayStage("okuma1", "01-1", "01-2", ReadAndAnswer()))
     End Sub
 
     <Fact>
@@ -203,14 +204,8 @@ Public Class JobTests
         Next
         ' The words pop at the pace of the last reading: 6000 words a minute is 10 ms each.
         SELLEDOR.Database.Retrieve("dbo.SubmitReadingPerformance N'kelime1',N'parola',N'01-1',1,6000,24000,10000,10,N''")
-        Dim Steps = OpenStage("kelime1", "01-5")
         ' The words pop by themselves; there is no reading to stop.
-        Steps.AddRange(ReadAndAnswer().Where(Function(S, i) i <> 1))
-        Steps.Add((Function() GuiStages.Visible, Sub() App.ClickedKey = Keys.Escape))
-        Run(Steps.ToArray())
-        Dim Progress = StageStates("kelime1")
-        Assert.StartsWith("COMPLETED", Progress("01-5"))
-        Assert.Equal("ENABLED", Progress("01-6"))
+        Assert.StartsWith("COMPLETED", PlayStage("kelime1", "01-5", "01-6", ReadAndAnswer().Where(Function(S, i) i <> 1)))
     End Sub
 
     <Fact>
@@ -243,14 +238,13 @@ Public Class JobTests
         Dim Answered As Date = Date.MaxValue
         Dim Wrong As SELLEDOR.ZsButton = Nothing
         Dim RightButton = Function(Round As Integer) BtnObjectPopQuestions.First(Function(B) B.TextValue = AppPOExc.ExcAnswer(Round).ToString())
-        Dim Steps = OpenStage("nesne1", "01-3")
-        Steps.AddRange({
+        Dim Steps As New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
             (Function() GuiObjectPopInfo.Visible, Sub() App.ClickedKey = Keys.Enter),
             (Function() GuiObjectPopQuestion.Visible, Sub()
                                                           Wrong = BtnObjectPopQuestions.First(Function(B) B IsNot RightButton(0))
                                                           Click(Wrong)
                                                       End Sub),
-            (Function() Not Wrong.Enabled AndAlso Field("ClickedZsButton") Is Nothing, Sub() Click(RightButton(0)))})
+            (Function() Not Wrong.Enabled AndAlso Field("ClickedZsButton") Is Nothing, Sub() Click(RightButton(0)))}
         For Round As Integer = 1 To 3
             Dim This As Integer = Round
             Steps.Add((Function() GuiObjectPopInfo.Visible, Sub() App.ClickedKey = Keys.Enter))
@@ -260,11 +254,7 @@ Public Class JobTests
                                                                 End Sub))
         Next
         Steps.Add((Function() GuiObjectPopReview.Visible AndAlso (Now - Answered).TotalSeconds > 12, Sub() App.ClickedKey = Keys.Enter))
-        Steps.Add((Function() GuiStages.Visible, Sub() App.ClickedKey = Keys.Escape))
-        Run(Steps.ToArray())
-        Dim Progress = StageStates("nesne1")
-        Assert.Equal("COMPLETED4", Progress("01-3"))
-        Assert.Equal("ENABLED", Progress("01-4"))
+        Assert.Equal("COMPLETED4", PlayStage("nesne1", "01-3", "01-4", Steps))
     End Sub
 
     <Fact>
