@@ -355,7 +355,7 @@ Partial Public Class AppForm
             End If
             .AddText(TrText(100), "Calibri", 14, InfoFontBrush, New Rectangle(108, 179, 180, 30), False)
             If StoryGoal > 0 Then
-                .AddText(TrText(121) & MS2Str(StoryReadTime), "Calibri", 14, InfoFontBrush, New Rectangle(108, 269, 180, 30), False)
+                .AddText(TrText(121) & MS2Str(StoryGoal), "Calibri", 14, InfoFontBrush, New Rectangle(108, 269, 180, 30), False)
             Else
                 .AddText(TrText(121) & " -", "Calibri", 14, InfoFontBrush, New Rectangle(108, 269, 180, 30), False)
             End If
@@ -381,7 +381,7 @@ Partial Public Class AppForm
             End If
             .AddText(TrText(83), "Calibri", 14, InfoFontBrush, New Rectangle(343, 179, 180, 30), False)
             If StoryLPMGoal > 0 Then
-                .AddText(TrText(121) & StoryLPM.ToString("#,##0"), "Calibri", 14, InfoFontBrush, New Rectangle(343, 269, 180, 30), False)
+                .AddText(TrText(121) & StoryLPMGoal.ToString("#,##0"), "Calibri", 14, InfoFontBrush, New Rectangle(343, 269, 180, 30), False)
             Else
                 .AddText(TrText(121) & " -", "Calibri", 14, InfoFontBrush, New Rectangle(343, 269, 180, 30), False)
             End If
@@ -402,7 +402,7 @@ Partial Public Class AppForm
             End If
             .AddText(TrText(84), "Calibri", 14, InfoFontBrush, New Rectangle(578, 179, 180, 30), False)
             If StorySPMGoal > 0 Then
-                .AddText(TrText(121) & StorySPM.ToString("#,##0"), "Calibri", 14, InfoFontBrush, New Rectangle(578, 269, 180, 30), False)
+                .AddText(TrText(121) & StorySPMGoal.ToString("#,##0"), "Calibri", 14, InfoFontBrush, New Rectangle(578, 269, 180, 30), False)
             Else
                 .AddText(TrText(121) & " -", "Calibri", 14, InfoFontBrush, New Rectangle(578, 269, 180, 30), False)
             End If
@@ -423,7 +423,7 @@ Partial Public Class AppForm
             End If
             .AddText(TrText(85), "Calibri", 14, InfoFontBrush, New Rectangle(813, 179, 180, 30), False)
             If StoryWPMGoal > 0 Then
-                .AddText(TrText(121) & StoryWPM.ToString("#,##0"), "Calibri", 14, InfoFontBrush, New Rectangle(813, 269, 180, 30), False)
+                .AddText(TrText(121) & StoryWPMGoal.ToString("#,##0"), "Calibri", 14, InfoFontBrush, New Rectangle(813, 269, 180, 30), False)
             Else
                 .AddText(TrText(121) & " -", "Calibri", 14, InfoFontBrush, New Rectangle(813, 269, 180, 30), False)
             End If

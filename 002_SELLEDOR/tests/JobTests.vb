@@ -206,6 +206,10 @@ Public Class JobTests
         SELLEDOR.Database.Retrieve("dbo.SubmitReadingPerformance N'kelime1',N'parola',N'01-1',1,6000,24000,10000,10,N''")
         ' The words pop by themselves; there is no reading to stop.
         Assert.StartsWith("COMPLETED", PlayStage("kelime1", "01-5", "01-6", ReadAndAnswer().Where(Function(S, i) i <> 1)))
+        ' The review's goal line shows the goal that the stars are counted against, not the time read.
+        Dim Texts = CType(GetType(SELLEDOR.Gui).GetField("AdditionalTexts", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(GuiReadReview), IEnumerable(Of SELLEDOR.AdditionalTextStructure)).Select(Function(T) T.Text)
+        Assert.Contains(TrText(121) & MS2Str(AppStory.Goal), Texts)
+        Assert.DoesNotContain(TrText(121) & MS2Str(AppStory.ReadTime), Texts)
     End Sub
 
     <Fact>
