@@ -7,7 +7,7 @@ Public Class HandOverTests
     Private Shared Function RunProgram(Optional ByVal Server As String = Nothing) As String
         Dim Start As New ProcessStartInfo("mono", """" & IO.Path.Combine(AppContext.BaseDirectory, "SELLEDOR.exe") & """") With {.UseShellExecute = False, .RedirectStandardOutput = True}
         If Server IsNot Nothing Then Start.EnvironmentVariables("SELLEDOR_QUERY_SERVER") = Server
-        Using Program As Process = Process.Start(Start)
+        Using Program As Diagnostics.Process = Diagnostics.Process.Start(Start)
             Dim Output As String = Program.StandardOutput.ReadToEnd()
             Program.WaitForExit()
             Return Output
@@ -49,7 +49,7 @@ Public Class HandOverTests
         Dim Port As Integer = CType(Free.LocalEndpoint, Net.IPEndPoint).Port
         Free.Stop()
         Dim ServerStart As New ProcessStartInfo("dotnet", """" & Repository & "stubs/QueryServer/bin/Debug/net10.0/QueryServer.dll"" --port " & Port & " --build 1774 --state " & IO.Path.GetTempFileName()) With {.UseShellExecute = False, .RedirectStandardOutput = True}
-        Using Server As Process = Process.Start(ServerStart)
+        Using Server As Diagnostics.Process = Diagnostics.Process.Start(ServerStart)
             Server.StandardOutput.ReadLine()
             Assert.Contains("güncelleyicisinin", RunProgram("http://127.0.0.1:" & Port & "/ahobquery.asp?"))
             Server.Kill()

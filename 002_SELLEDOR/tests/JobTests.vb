@@ -34,6 +34,28 @@ Public Class JobTests
     End Sub
 
     <Fact>
+    Public Sub WebPagesGoToTheBrowserAndTheFormGoesOn()
+        Boot()
+        NewAccount("web1")
+        ' The desktop's opener hands a web address to the program named in BROWSER; this one writes it down.
+        Dim Opened As String = IO.Path.GetTempFileName()
+        Dim Browser As String = IO.Path.GetTempFileName()
+        IO.File.WriteAllText(Browser, "echo ""$1"" >> '" & Opened & "'")
+        Environment.SetEnvironmentVariable("BROWSER", "sh " & Browser)
+        Dim Pages = Function() IO.File.ReadAllLines(Opened)
+        Run((Function() GuiLogin.Visible, Sub() Click("Forgot password")),
+            (Function() Pages().Length = 1, Sub()
+                                                TxtLoginName.Text = "web1"
+                                                TxtPassword.Text = "parola"
+                                                Click("Login request")
+                                            End Sub),
+            (Function() GuiMenu.Visible, Sub() Click("Menu 17")),
+            (Function() Pages().Length = 2, Sub() Click("Menu 13")))
+        Assert.Equal({PasswordServer, HomePage}, Pages())
+        Assert.True(GuiLogin.Visible)
+    End Sub
+
+    <Fact>
     Public Sub NewUserWizardChecksEachStepAndCreatesTheAccount()
         Boot()
         Run((Function() GuiLogin.Visible, Sub() Click("New user request")),
