@@ -363,6 +363,7 @@ Partial Public Class AppForm
                 .Dispose()
 
             End With
+            Focus()
         End If
 
         Return True

@@ -284,6 +284,7 @@ NewUserStep3:
     Private Sub ShowAnket()
         Dim AF As AnketForm = New AnketForm
         AF.ShowDialog(Me)
+        Focus()
         AF.Dispose()
     End Sub
 

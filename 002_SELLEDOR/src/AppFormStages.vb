@@ -145,6 +145,7 @@ Partial Public Class AppForm
         MyM.Label1.Text = Title
         MyM.Label2.Text = Message
         MyM.ShowDialog()
+        Focus()
         MyM.Dispose()
         Return True
     End Function
@@ -234,6 +235,7 @@ Partial Public Class AppForm
         MyC.TopMost = True
         MyC.Bounds = AppBounds
         MyC.ShowDialog()
+        Focus()
         MyC.Dispose()
         ' This disposes the GetUserStats table. The GetUserCert table was already disposed above.
         MyRes.Dispose()

@@ -151,7 +151,8 @@ Public Class JobTests
                  Messages.Add(Messenger.Label1.Text)
                  Messenger.Button1.PerformClick()
              End Sub),
-            (Function() Not Application.OpenForms.OfType(Of SELLEDOR.MessengerForm).Any(), Sub() App.ClickedKey = Keys.Escape))
+            (Function() Field("ClickedZsButton") Is Nothing, Sub() PressKey("Escape")),
+            (Function() GuiMenu.Visible, Sub() Return))
         Assert.Equal({"Önce diğer aşamaları tamamlayın."}, Messages)
         Assert.True(GuiMenu.Visible)
     End Sub
@@ -284,13 +285,20 @@ Public Class JobTests
     End Sub
 
     <Fact>
-    Public Sub CertificateIsSavedAndShown()
+    Public Sub CertificateIsSavedAndShownThenTheMapTakesKeys()
         Boot()
         NewAccount("belge1")
-        SelledorUsr = "belge1"
+        For Each Stage As String In StageStates("belge1").Keys.TakeWhile(Function(S) S <> "P1")
+            SELLEDOR.Database.Retrieve("dbo.SetUserStars N'belge1',N'parola',N'" & Stage & "',3")
+        Next
         Dim Folder As String = FileIO.SpecialDirectories.MyDocuments & "/SELLEDOR Sertifikaları"
-        Dim Shown As List(Of String) = Captions(Sub() Invoke("ShowCert", "P1"))
-        Assert.Equal({"CertForm"}, Shown)
+        Dim Certificate = Function() Application.OpenForms.OfType(Of SELLEDOR.CertForm).FirstOrDefault()
+        Run((Function() GuiLogin.Visible, Sub() LogIn("belge1", "parola")),
+            (Function() GuiMenu.Visible, Sub() Click("Menu 1")),
+            (Function() GuiStages.Visible, Sub() Click("P1")),
+            (Function() Certificate() IsNot Nothing AndAlso Certificate().Visible, Sub() Certificate().DialogResult = DialogResult.OK),
+            (Function() Field("ClickedZsButton") Is Nothing, Sub() PressKey("Escape")),
+            (Function() GuiMenu.Visible, Sub() Return))
         Assert.Single(IO.Directory.GetFiles(Folder, "SELLEDOR 1. Kur başarı belgesi*.jpg"))
     End Sub
 

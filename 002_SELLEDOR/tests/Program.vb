@@ -28,6 +28,13 @@ Public Module Program
         Invoke("ClickHandler", Button, EventArgs.Empty)
     End Sub
 
+    ''' <summary>
+    ''' Presses a key on the display, so that it reaches the window that has the keyboard.
+    ''' </summary>
+    Public Sub PressKey(ByVal Key As String)
+        Diagnostics.Process.Start("xdotool", "key " & Key).WaitForExit()
+    End Sub
+
     Public Sub Boot()
         If App IsNot Nothing Then
             If Not GuiLogin.Visible Then Invoke("Login")
