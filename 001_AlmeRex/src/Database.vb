@@ -13,9 +13,7 @@ Public Module Database
     Dim MyWebClient As New System.Net.WebClient
     Dim WebString As String = ""
 
-    Dim CurrentQuery As String = ""
     Private WithEvents BgW As System.ComponentModel.BackgroundWorker
-    Dim ResultTable As System.Data.DataTable
     Dim WebSession As String = Setting.MySetting("WEBSESSIONID")
     Private CbDone As Boolean = False
 
@@ -104,6 +102,9 @@ Public Module Database
             ResultTable.Columns.Add("Result", WebString.GetType)
             ResultTable.Rows.Add()
             ResultTable.Rows(0).Item(0) = "FAIL"
+            ' A session the server no longer knows is asked for again by the next query.
+            WebSession = "n/a"
+            Setting.MySetting("WEBSESSIONID") = WebSession
             Return (ResultTable)
         End If
         WebString = Mid(WebString, SearchPos)
@@ -143,19 +144,32 @@ Public Module Database
         Return ResultTable
     End Function
 
-    Private Sub RetrieveResults(ByVal sender As Object, ByVal e As System.EventArgs)
-        If ConnType = ConnectionTypes.DB Then
-            ResultTable = RetrieveSql(CurrentQuery)
-            If ResultTable.TableName = "ERROR" Then
-                If Mid(ResultTable.Rows(0)(0), 1, 10) = "[DBNETLIB]" Then
-                    ConnType = ConnectionTypes.Web
-                    ResultTable.Dispose()
-                    ResultTable = RetrieveWeb(CurrentQuery)
+    ''' <summary>
+    ''' e.Argument is the pair {query, result} of one Retrieve call; the result goes to its second
+    ''' place. A query that throws gives a one-cell "ERROR" table with the message, as RetrieveSql does.
+    ''' </summary>
+    Private Sub RetrieveResults(ByVal sender As Object, ByVal e As System.ComponentModel.DoWorkEventArgs)
+        Dim Query As Object() = e.Argument
+        Dim CurrentQuery As String = Query(0), ResultTable As System.Data.DataTable
+        Try
+            If ConnType = ConnectionTypes.DB Then
+                ResultTable = RetrieveSql(CurrentQuery)
+                If ResultTable.TableName = "ERROR" Then
+                    If Mid(ResultTable.Rows(0)(0), 1, 10) = "[DBNETLIB]" Then
+                        ConnType = ConnectionTypes.Web
+                        ResultTable.Dispose()
+                        ResultTable = RetrieveWeb(CurrentQuery)
+                    End If
                 End If
+            Else
+                ResultTable = RetrieveWeb(CurrentQuery)
             End If
-        Else
-            ResultTable = RetrieveWeb(CurrentQuery)
-        End If
+        Catch ex As Exception
+            ResultTable = New System.Data.DataTable("ERROR")
+            ResultTable.Columns.Add("Result")
+            ResultTable.Rows.Add(ex.Message)
+        End Try
+        Query(1) = ResultTable
     End Sub
     Public Function Retrieve(ByVal Cmd As String, Optional FieldList As String() = Nothing) As System.Data.DataTable
         If BgW Is Nothing Then
@@ -168,15 +182,14 @@ Public Module Database
         Loop
 
 
-        If ResultTable IsNot Nothing Then
-            ResultTable.Dispose()
-        End If
-
-        CurrentQuery = Cmd
-        BgW.RunWorkerAsync()
+        ' Each call keeps its own query and result, so a call made by an event that this wait lets
+        ' run does not take the other's result.
+        Dim Query As Object() = {Cmd, Nothing}
+        BgW.RunWorkerAsync(Query)
         Do While BgW.IsBusy
             System.Windows.Forms.Application.DoEvents()
         Loop
+        Dim ResultTable As System.Data.DataTable = Query(1)
 
         If FieldList IsNot Nothing Then
             For p = 0 To ResultTable.Columns.Count - 1

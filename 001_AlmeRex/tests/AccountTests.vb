@@ -63,4 +63,9 @@ Public Class AccountTests
         Assert.Equal("NOT EXISTS", Answer.Rows(0)(0))
     End Sub
 
+    <Fact>
+    Public Sub EachQueryGetsItsOwnAnswerAndAnUnreachableServerAnError()
+        CheckRetrieve(Function(Query) AlmeRex.Database.Retrieve(Query), "dbo.InstallerRegions N'city'", Function(Cities) Cities.Rows.Count > 1)
+    End Sub
+
 End Class

@@ -21,6 +21,26 @@ Public Module Dialogs
         Closer.Stop()
         Return Seen
     End Function
+
+    ''' <summary>
+    ''' Checks a part's Database.Retrieve: a query that an event sends while another one waits for its
+    ''' answer gets its own answer, and the other one too; with nothing listening at the query
+    ''' server's address the answer is an "ERROR" table.
+    ''' </summary>
+    Public Sub CheckRetrieve(ByVal Retrieve As Func(Of String, Data.DataTable), ByVal Query As String, ByVal Answered As Func(Of Data.DataTable, Boolean))
+        Dim Inner As Data.DataTable = Nothing
+        Threading.SynchronizationContext.Current.Post(Sub(State) Inner = Retrieve("IsExistingUser N'kimseyok'"), Nothing)
+        Dim Outer As Data.DataTable = Retrieve(Query)
+        Assert.Equal("NOT EXISTS", Inner.Rows(0)(0))
+        Assert.True(Answered(Outer))
+        Dim Server As String = Environment.GetEnvironmentVariable("SELLEDOR_QUERY_SERVER")
+        Environment.SetEnvironmentVariable("SELLEDOR_QUERY_SERVER", "http://127.0.0.1:1/ahobquery.asp?")
+        Try
+            Assert.Equal("ERROR", Retrieve(Query).TableName)
+        Finally
+            Environment.SetEnvironmentVariable("SELLEDOR_QUERY_SERVER", Server)
+        End Try
+    End Sub
 End Module
 
 ''' <summary>

@@ -16,8 +16,6 @@ Module Database
   Dim MyWebClient As New WebClient
   Dim WebString As String = ""
   Private WithEvents BgW As BackgroundWorker
-  Dim CurrentQuery As String = ""
-  Dim ResultTable As DataTable
   Dim WebSession As String = MySetting("WEBSESSIONID", "n/a")
   Private Function QueryEncoder(ByVal Qry As String) As String
     Dim Res As String = ""
@@ -94,6 +92,9 @@ Module Database
       result.Columns.Add("Result", WebString.GetType)
       result.Rows.Add()
       result.Rows(0).Item(0) = "FAIL"
+      ' A session the server no longer knows is asked for again by the next query.
+      WebSession = "n/a"
+      MySetting("WEBSESSIONID", "n/a") = WebSession
     Else
       WebString = Mid(WebString, pointer)
       marker = "[ENDOFFILE]"
@@ -126,19 +127,32 @@ Module Database
     End If
     Return result
   End Function
-  Private Sub RetrieveResults(ByVal sender As Object, ByVal e As System.EventArgs)
-    If ConnType = ConnectionTypes.DB Then
-      ResultTable = RetrieveSql(CurrentQuery)
-      If ResultTable.TableName = "ERROR" Then
-        If Mid(CStr(ResultTable.Rows(0).Item(0)), 1, 10) = "[DBNETLIB]" Then
-          ConnType = ConnectionTypes.Web
-          ResultTable.Dispose()
-          ResultTable = RetrieveWeb(CurrentQuery)
+  ''' <summary>
+  ''' e.Argument is the pair {query, result} of one Retrieve call; the result goes to its second
+  ''' place. A query that throws gives a one-cell "ERROR" table with the message, as RetrieveSql does.
+  ''' </summary>
+  Private Sub RetrieveResults(ByVal sender As Object, ByVal e As DoWorkEventArgs)
+    Dim Query As Object() = e.Argument
+    Dim CurrentQuery As String = Query(0), ResultTable As DataTable
+    Try
+      If ConnType = ConnectionTypes.DB Then
+        ResultTable = RetrieveSql(CurrentQuery)
+        If ResultTable.TableName = "ERROR" Then
+          If Mid(CStr(ResultTable.Rows(0).Item(0)), 1, 10) = "[DBNETLIB]" Then
+            ConnType = ConnectionTypes.Web
+            ResultTable.Dispose()
+            ResultTable = RetrieveWeb(CurrentQuery)
+          End If
         End If
+      Else
+        ResultTable = RetrieveWeb(CurrentQuery)
       End If
-    Else
-      ResultTable = RetrieveWeb(CurrentQuery)
-    End If
+    Catch err As Exception
+      ResultTable = New DataTable("ERROR")
+      ResultTable.Columns.Add("Result")
+      ResultTable.Rows.Add(err.Message)
+    End Try
+    Query(1) = ResultTable
   End Sub
   Public Function Retrieve(ByVal Cmd As String, Optional ByVal FieldList() As String = Nothing) As DataTable
     If BgW Is Nothing Then
@@ -148,12 +162,14 @@ Module Database
     Do While BgW.IsBusy
       Application.DoEvents()
     Loop
-    If ResultTable IsNot Nothing Then ResultTable.Dispose()
-    CurrentQuery = Cmd
-    BgW.RunWorkerAsync()
+    ' Each call keeps its own query and result, so a call made by an event that this wait lets
+    ' run does not take the other's result.
+    Dim Query As Object() = {Cmd, Nothing}
+    BgW.RunWorkerAsync(Query)
     Do While BgW.IsBusy
       Application.DoEvents()
     Loop
+    Dim ResultTable As DataTable = Query(1)
     If FieldList IsNot Nothing Then
       For I As Int32 = 0 To ResultTable.Columns.Count - 1
         ResultTable.Columns(I).ColumnName = FieldList(I)

@@ -11,6 +11,14 @@ Public Class JobTests
         SELLEDOR.Database.Retrieve("dbo.CreateNewUser N'a@b.c',N'" & Login & "',N'parola',N'Deniz Ak',N'deniz',N'1','2011-01-01',601,N'MERKEZ',1,3,N'B'")
     End Sub
 
+    ''' <summary>
+    ''' The stars the reading review stacks in its comprehension column, at x 900.
+    ''' </summary>
+    Private Shared Function ComprehensionStarsShown() As Integer
+        Dim Bitmaps = CType(GetType(SELLEDOR.Gui).GetField("AdditionalBitmaps", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(GuiReadReview), IEnumerable(Of SELLEDOR.AdditionalBitmapStructure))
+        Return Bitmaps.Count(Function(B) B.Bounds.X = CInt(900 * AppScale.Width))
+    End Function
+
     Friend Shared Function StageStates(ByVal Login As String) As Dictionary(Of String, String)
         Return SELLEDOR.Database.Retrieve("dbo.GetUserProgress N'" & Login & "',N'parola'").Rows.Cast(Of Data.DataRow)().ToDictionary(Function(R) CStr(R(0)), Function(R) CStr(R(1)))
     End Function
@@ -216,6 +224,9 @@ Public Class JobTests
         Boot()
         NewAccount("okuma1")
         Assert.StartsWith("COMPLETED", PlayStage("okuma1", "01-1", "01-2", ReadAndAnswer()))
+        ' Ten right answers are five comprehension stars, one per star.
+        Assert.Equal(5, AppStory.ComprehensionStars)
+        Assert.Equal(5, ComprehensionStarsShown())
     End Sub
 
     <Fact>
@@ -233,6 +244,7 @@ Public Class JobTests
         Dim Texts = CType(GetType(SELLEDOR.Gui).GetField("AdditionalTexts", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(GuiReadReview), IEnumerable(Of SELLEDOR.AdditionalTextStructure)).Select(Function(T) T.Text)
         Assert.Contains(TrText(121) & MS2Str(AppStory.Goal), Texts)
         Assert.DoesNotContain(TrText(121) & MS2Str(AppStory.ReadTime), Texts)
+        Assert.Equal(AppStory.ComprehensionStars, ComprehensionStarsShown())
     End Sub
 
     <Fact>
@@ -251,6 +263,31 @@ Public Class JobTests
                               End Sub))
         Assert.Equal(2, Objects)
         Assert.True(GuiMenu.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub EscapeFromAnExercisesQuestionGoesBackToTheExerciseList()
+        Boot()
+        NewAccount("egzersiz2")
+        ' The fastest pace for the shortest time: 250 ms an object for 20 s.
+        SELLEDOR.Setting.MySetting("egzersiz2ExcerciseSpeed", 1) = 99
+        SELLEDOR.Setting.MySetting("egzersiz2Excercise Duration", 30) = 20
+        Run((Function() GuiLogin.Visible, Sub() LogIn("egzersiz2", "parola")),
+            (Function() GuiMenu.Visible, Sub() Click("Menu 2")),
+            (Function() GuiExcercises.Visible, Sub() Click("FE-1")),
+            (Function() GuiObjectPopInfo.Visible, Sub() App.ClickedKey = Keys.Enter),
+            (Function() GuiObjectPopQuestion.Visible, Sub() App.ClickedKey = Keys.Escape),
+            (Function() GuiExcercises.Visible OrElse GuiStages.Visible, Sub()
+                                                                          Assert.True(GuiExcercises.Visible)
+                                                                          App.ClickedKey = Keys.Escape
+                                                                      End Sub),
+            (Function() GuiMenu.Visible AndAlso App.ClickedKey = Keys.None, Sub() App.ClickedKey = Keys.Escape))
+        Assert.True(GuiMenu.Visible)
+    End Sub
+
+    <Fact>
+    Public Sub EachQueryGetsItsOwnAnswerAndAnUnreachableServerAnError()
+        CheckRetrieve(Function(Query) SELLEDOR.Database.Retrieve(Query), "dbo.GetLanguages", Function(Languages) CStr(Languages.Rows(0)(1)) = "TR")
     End Sub
 
     <Fact>
