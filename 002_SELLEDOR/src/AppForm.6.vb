@@ -202,7 +202,7 @@ Partial Public Class AppForm
                 Loop
                 GuiObjectPopQuestion.Visible = False
                 If ClickedKey = Keys.Escape Then
-                    ShowStages()
+                    If Mid(StageID, 1, 2) = "FE" Then ShowExcercises() Else ShowStages()
                     Exit Sub
                 End If
             Next

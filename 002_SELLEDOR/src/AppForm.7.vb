@@ -63,7 +63,7 @@ Partial Public Class AppForm
         ' The fourth character of the stage code picks the display mode, as in "22-5". Only 5 and
         ' 6 set a scramble mode. Any other value leaves ScrambleMode Plain and VovelsMode empty.
         Select Case Mid(Stage, 4, 1)
-            Case 5
+            Case "5"
                 VovelsMode = "SCROLL"
                 ' This mapping from stage number to scramble mode is repeated for mode 6. The two
                 ' blocks differ only in VovelsMode, so change them together.
@@ -79,7 +79,7 @@ Partial Public Class AppForm
                     Case Else
                         ScrambleMode = Graphic.TextScramble.Plain
                 End Select
-            Case 6
+            Case "6"
                 VovelsMode = "POP"
                 Select Case Mid(Stage, 1, 2)
                     Case "22"
@@ -471,11 +471,10 @@ Partial Public Class AppForm
             Do Until (Now - Started).TotalMilliseconds >= 500
                 Application.DoEvents()
             Loop
-            ' The column height comes straight from StoryComprehension, in the same layout as the
-            ' reading column.
-            If StoryComprehension > 0 Then
+            ' The column holds StoryComprehensionStars, in the same layout as the reading column.
+            If StoryComprehensionStars > 0 Then
                 .AddText(TrText(123), "Impact", 14, FirstViewBrush, New Rectangle(850, 568, 180, 30))
-                For x = 1 To StoryComprehension - 1
+                For x = 1 To StoryComprehensionStars - 1
                     Started = Now
                     Do Until (Now - Started).TotalMilliseconds >= 250 / Max(1, StoryOverAllStars)
                         Application.DoEvents()
@@ -489,7 +488,7 @@ Partial Public Class AppForm
                 Do Until (Now - Started).TotalMilliseconds >= 250 / Max(1, StoryOverAllStars)
                     Application.DoEvents()
                 Loop
-                .AddBitmap(ReviewObjects(4), New Point(900, 560 - StoryComprehension * 22), True)
+                .AddBitmap(ReviewObjects(4), New Point(900, 560 - StoryComprehensionStars * 22), True)
                 ' With no overall stars, the fixed "00" sound is used and the counter does not
                 ' advance.
                 If StoryOverAllStars > 0 Then

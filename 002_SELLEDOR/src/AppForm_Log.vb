@@ -481,11 +481,11 @@ Partial Public Class AppForm
                                 Application.DoEvents()
                             Loop
 
-                            If Comprehension > 0 Then
+                            If ComprehensionStars > 0 Then
                                 .AddText(TrText(123), "Impact", 14, ReviewStarsBrush, New Rectangle(850, 568, 180, 30), False, False, False, Graphic.TextScramble.Plain, False)
                                 ' Comprehension stars stack the same way in the right-hand column,
-                                ' one per point of Comprehension.
-                                For j As Integer = 1 To Comprehension - 1
+                                ' one per comprehension star.
+                                For j As Integer = 1 To ComprehensionStars - 1
                                     WaitStart = Now
                                     Do Until (Now - WaitStart).TotalMilliseconds >= (250 / Math.Max(1, OverAllStars))
                                         Application.DoEvents()
@@ -499,7 +499,7 @@ Partial Public Class AppForm
                                 Do Until (Now - WaitStart).TotalMilliseconds >= (250 / Math.Max(1, OverAllStars))
                                     Application.DoEvents()
                                 Loop
-                                .AddBitmap(ReviewObjects(4), New Point(900, 560 - Comprehension * 22), True)
+                                .AddBitmap(ReviewObjects(4), New Point(900, 560 - ComprehensionStars * 22), True)
                                 ' With no overall stars the closing sound is fixed at "00" and the
                                 ' counter is not advanced.
                                 If OverAllStars > 0 Then
