@@ -346,7 +346,7 @@ Partial Public Class AppForm
             GuiGameScore.AddText(TrText(336) & vbCrLf & Line(337, MinGameLevelForStars) & Line(338, Reached) &
                                  Line(339, TimeSpan.FromMilliseconds(.TotalTime).ToString("hh\:mm\:ss")) & Line(340, (.OverallProgress / .OverallCount).ToString("0%")) &
                                  TrText(341) & vbCrLf & Line(342, .OverallCount) & Line(343, .OverallProgress + .Failures) & Line(344, .Failures) &
-                                 TrText(345) & vbCrLf & Line(346, .LivesGiven) & Line(347, .OwnedLives) & Line(348, -.LostLives) & Line(349, .Lives) &
+                                 TrText(345) & vbCrLf & Line(346, .LivesGiven) & Line(347, .OwnedLives) & Line(348, .LostLives) & Line(349, .Lives) &
                                  TrText(350) & vbCrLf & Line(351, (.TimeBest / 1000).ToString("0.00")) & Line(352, (.TimeWorst / 1000).ToString("0.00")) & Line(353, (.TimeAverage / 1000).ToString("0.00")) &
                                  TrText(354) & vbCrLf & Line(351, .ScoreBest) & Line(352, .ScoreWorst) & Line(353, .ScoreAverage) &
                                  TrText(355) & vbCrLf & Line(356, .ComboSuccessCount) & Line(357, .ComboMaximumCount) & Line(358, .ComboMinimumCount) & Line(359, .ComboFailCount),

@@ -439,11 +439,11 @@ Public Class ScoreBoardClass
             KillLive(SirenSound)
             Killcombo()
         End If
+        ' Raw score covers non-combo hits only; Math.Max keeps a run of misses alone from dividing
+        ' by zero. 4,500 over 3 hits gives 1,500. It is set before SetScore draws its board.
+        OutAvgScore = OutRawScore / Math.Max(1, ScoreAvgCounter)
         SetScore(scr + Score)
         DrawTimerSubs()
-        ' Raw score covers non-combo hits only; Math.Max keeps a run of misses alone from dividing
-        ' by zero. 4,500 over 3 hits gives 1,500.
-        OutAvgScore = OutRawScore / Math.Max(1, ScoreAvgCounter)
         Return True
     End Function
     Dim OutScoreBounds As Rectangle, OutScoreBoard As Bitmap, OutMaxScoreBounds As Rectangle, OutMaxScoreBoard As Bitmap, OutLastScoreBounds As Rectangle, OutLastScoreBoard As Bitmap, OutAvgScoreBounds As Rectangle, OutAvgScoreBoard As Bitmap
@@ -1049,7 +1049,7 @@ Public Class ScoreBoardClass
     Private Sub KillLive(Optional ByVal SirenSound As Boolean = True)
         ' Clamped at zero.
         OutLivesCount = Math.Max(0, OutLivesCount - 1)
-        OutLostLives -= 1
+        OutLostLives += 1
         ' The siren is queued only when the lives board is visible and the caller did not turn it
         ' off.
         If SBC_LivesVisible And SirenSound Then FxQueue.Add("siren")
@@ -1197,10 +1197,6 @@ Public Class ScoreBoardClass
             ' "combodown".
             If CurrentComboCount > 5 Then
                 FxQueue.Add("comboout")
-                ' Bonus is n(n+1)/2 × 100 × level². For example, a chain of 6 at level 3 gives 21
-                ' × 100 × 9 = 18,900. It is passed with IsCombo True, so it raises the score but
-                ' leaves the hit count, raw score, histories and progress alone.
-                AddScore(CurrentComboCount * (CurrentComboCount + 1) / 2 * 100 * (OutLevel ^ 2), True, True)
                 ComboMaxCount = Math.Max(ComboMaxCount, CurrentComboCount)
                 TotalOverallComboCount += CurrentComboCount
                 If ComboMinCount = 0 Then ComboMinCount = CurrentComboCount Else ComboMinCount = Math.Min(ComboMinCount, CurrentComboCount)
@@ -1212,6 +1208,11 @@ Public Class ScoreBoardClass
                 ' "C006"; counts of 1000 or more take four digits.
                 OutComboHistory &= "C" & CurrentComboCount.ToString("000")
                 CurrentComboCount = 0
+                ' Bonus is n(n+1)/2 × 100 × level². For example, a chain of 6 at level 3 gives 21
+                ' × 100 × 9 = 18,900. It is passed with IsCombo True, so it raises the score but
+                ' leaves the hit count, raw score, histories and progress alone. The count is reset
+                ' first, so the combo boards AddScore redraws do not start the chain's sound again.
+                AddScore(ComboLastCount * (ComboLastCount + 1) / 2 * 100 * (OutLevel ^ 2), True, True)
                 UpdateComboDetails()
             Else
                 FxQueue.Add("combodown")
@@ -1233,7 +1234,7 @@ Public Class ScoreBoardClass
         ' three digits, e.g. "F012".
         If CurrentComboCount > 5 Then CurrentComboFail += 1 : OutComboHistory &= "F" & CurrentComboCount.ToString("000")
         CurrentComboCount = 0
-        FxQueue.Add("combodown")
+        ' SetCombo's expiry branch queues "combodown".
         SetCombo()
         UpdateComboDetails()
     End Sub

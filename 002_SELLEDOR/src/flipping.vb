@@ -143,10 +143,10 @@ Public Class FlipBoard
                 AllDone = FlipChars(charIdx).Flip() And AllDone
             Next
 
-            StepNow = Math.Min(StepNow + 0.5, OutLength - 1)
-            ' The board is not finished until every character has joined, even if the earlier ones
-            ' already match.
+            ' The board is not finished until every character has joined this pass, even if the
+            ' earlier ones already match.
             If StepNow <> OutLength - 1 Then AllDone = False
+            StepNow = Math.Min(StepNow + 0.5, OutLength - 1)
             If OutImage IsNot Nothing Then OutImage.Dispose()
 
             OutImage = New Bitmap(OutBounds.Width, OutBounds.Height, Imaging.PixelFormat.Format32bppArgb)

@@ -34,6 +34,9 @@ Public Class GameTests
                                                          Assert.Equal(GameStat.Score, Values(0))
                                                          Assert.Equal(0L, Values(4))
                                                          Assert.Equal(Values.Take(7).Sum(), Values(7))
+                                                         ' The lives board shows "0"; a new value flips its last character too.
+                                                         Flippers(4).Print("7")
+                                                         Assert.Equal("7", GetType(SELLEDOR.FlipChar).GetField("CurrentValue", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Flippers(4).FlipChars.Last()))
                                                          App.ClickedKey = Keys.Enter
                                                      End Sub))
         Steps.Add((Function() GuiGameMenu.Enabled, Sub() App.ClickedKey = Keys.Escape))
@@ -52,7 +55,10 @@ Public Class GameTests
             CType(Sub()
                       If k = 1 Then Assert.True(GameStat.Score > 0)
                       If k = Rights Then Lives = GameStat.Lives
-                      If k = Rights + 1 Then Assert.Equal(Lives - 1, GameStat.Lives)
+                      If k = Rights + 1 Then
+                          Assert.Equal(Lives - 1, GameStat.Lives)
+                          Assert.Equal(1, GameStat.LostLives)
+                      End If
                       Click(Pick(Buttons, k < Rights))
                   End Sub, Action)))
     End Function
