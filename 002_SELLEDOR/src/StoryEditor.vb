@@ -285,6 +285,8 @@ Partial Public Class StoryEditor
             SQLCom = SQLCom + SelledorUsr.Replace("'", "''") + "',N'"
             SQLCom = SQLCom + SelledorPwd.Replace("'", "''") + "'"
             aRes = Database.Retrieve(SQLCom, Nothing)
+            ' The question's id is kept, so the next save updates it instead of adding it again.
+            Questions(i).AccessibleName = aRes.Rows(0)(0)
             aRes.Dispose()
         Next
         RefreshStories(Nothing, Nothing)
@@ -343,7 +345,11 @@ Partial Public Class StoryEditor
             If InStr(AllowedChars, Mid(Dst, i, 1)) = 0 Then
                 Location = InStr(CodeToReplace, "<" & Mid(Dst, i, 1) & ">")
                 If Location = 0 Then
-                    NewChar = InputBox("[ " & Mid(Dst, i, 1) & " ] yerine konulacak karakter", "Bilinmeyen Karakter")
+                    ' Asked again until the replacement is made of allowed characters, or is empty,
+                    ' so the scan below cannot meet it again.
+                    Do
+                        NewChar = InputBox("[ " & Mid(Dst, i, 1) & " ] yerine konulacak karakter", "Bilinmeyen Karakter")
+                    Loop Until NewChar.All(Function(C) InStr(AllowedChars, C) > 0)
                     CodeToReplace = CodeToReplace + "<" & Mid(Dst, i, 1) & "><" & NewChar & ">"
                     Setting.MySetting("tobereplaced", "ÂAÊEÎİÔOÛUâaêeîiôoûu") = CodeToReplace
                     CodeToReplace = Setting.MySetting("tobereplaced", "ÂAÊEÎİÔOÛUâaêeîiôoûu")

@@ -34,6 +34,9 @@ Public Class StoryEditorTests
         Assert.Equal(Enumerable.Range(0, 10).Select(Function(i) "Soru " & i), Saved.Rows.Cast(Of Data.DataRow)().Select(Function(R) CStr(R(8))))
         Assert.Equal(Enumerable.Range(0, 10).Select(Function(i) i Mod 2 = 0), Saved.Rows.Cast(Of Data.DataRow)().Select(Function(R) CBool(R(9))))
         Assert.Equal("TASLAK Deneme", Saved.Rows(0)(1))
+        ' Saved again as it stands, the story keeps its ten questions.
+        Editor.btSave.PerformClick()
+        Assert.Equal(10, SELLEDOR.Database.Retrieve("dbo.GetStory N'editor1',N'parola',N'TR'," & StoryID).Rows.Count)
 
         ' Loading another story and then this one from the list fills the fields back.
         Editor.btNew.PerformClick()
@@ -54,6 +57,23 @@ Public Class StoryEditorTests
         Run(Steps.ToArray())
         Assert.Equal(StoryID, CLng(SELLEDOR.Database.Retrieve("dbo.GetLastReadingPerformance N'editor1',N'parola'").Rows(0)(2)))
         Assert.True(Editor.Visible)
+
+        ' Cleaning asks what an unknown character becomes; a reply that is not allowed itself is
+        ' asked again.
+        Dim Replies As New Queue(Of String)({"€", "e"})
+        Dim Answerer As New Timer With {.Interval = 50}
+        AddHandler Answerer.Tick, Sub()
+                                      For Each Asking As Form In Application.OpenForms.Cast(Of Form)().Where(Function(F) F.Modal AndAlso F.Visible AndAlso F.Text = "Bilinmeyen Karakter").ToList()
+                                          Asking.Controls.OfType(Of TextBox)().Single().Text = Replies.Dequeue()
+                                          Asking.Controls.OfType(Of Button)().First(Function(B) B.Text = "OK").PerformClick()
+                                      Next
+                                  End Sub
+        Answerer.Start()
+        Editor.dbStoryText.Text = "Ali okula gitti€"
+        Editor.Button1.PerformClick()
+        Answerer.Dispose()
+        Assert.Equal("Ali okula gittie", Editor.dbStoryText.Text)
+        Assert.Empty(Replies)
         Editor.Dispose()
     End Sub
 
