@@ -45,8 +45,8 @@ Public Module Graphic
         Else
             ' Four swaps per character, so most inner letters end up moved.
             For i As Integer = 1 To (Src.Length * 4) Step 1
-                sPos = AppRnd.Next(FirstChar + 1, LastChar - 1)
-                ePos = AppRnd.Next(FirstChar + 1, LastChar - 1)
+                sPos = AppRnd.Next(FirstChar + 1, LastChar)
+                ePos = AppRnd.Next(FirstChar + 1, LastChar)
                 tmp = Mid(wrd, sPos, 1)
                 Mid(wrd, sPos, 1) = Mid(wrd, ePos, 1)
                 Mid(wrd, ePos, 1) = tmp
@@ -376,6 +376,7 @@ Public Module Graphic
         ' shorter text raises the lower bound.
         Do
             hdtp_max = (maxSize + minSize) / 2
+            If fntP IsNot Nothing Then fntP.Dispose()
             fntP = New Font(FontFamily, hdtp_max)
             HeightCalculator.CalculateHeight(g, sText, fntP, Wdt)
 
@@ -410,8 +411,9 @@ Public Module Graphic
         _LocCurrent.X = 0 : _LocCurrent.Y = 0 : sLine = ""
         For lines As Integer = 0 To sBlended.Length - 1 Step 1
             ' The next word would pass the right edge. Decrementing the loop counter revisits this
-            ' word as the first word of the next line.
-            If (_LocCurrent.X + (_S(lines).Width)) > Wdt Then
+            ' word as the first word of the next line; a word wider than a whole line stays on its
+            ' empty line.
+            If (_LocCurrent.X + (_S(lines).Width)) > Wdt AndAlso sLine <> "" Then
                 LineFeed = True : fLineFeed = True
                 lines -= 1
             Else
@@ -459,6 +461,7 @@ Public Module Graphic
         Next
 
         g.Dispose()
+        fntP.Dispose()
 
         Return Canvas
     End Function
