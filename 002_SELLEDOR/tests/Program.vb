@@ -45,6 +45,8 @@ Public Module Program
         Start.Show()
         GetType(SELLEDOR.StartUpForm).GetMethod("StartInitialisation", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Start, {Nothing, EventArgs.Empty})
         App = SELLEDOR.My.MyProject.Forms.AppForm
+        ' A background sound that still loops when the tests end would keep the runner from unloading them.
+        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub(Sender, E) AppSound.StopBg()
         Run((Function() GuiLogin.Visible AndAlso CStr(Field("CurrentScreen")) = "LOGIN", Sub() Return))
     End Sub
 
