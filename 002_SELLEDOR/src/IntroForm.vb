@@ -25,6 +25,8 @@ Public Class IntroForm
 	Private MyMusic As NAudio.Wave.WaveOut
 
 	Private WFReader As NAudio.Wave.WaveFileReader
+	' The visualisation reads its own copy of the music, so it does not move playback's position.
+	Private GrafReader As NAudio.Wave.WaveFileReader
 
 	Private LStream As LoopStream
 	Private BARStream As NAudio.Wave.BlockAlignReductionStream
@@ -77,6 +79,7 @@ Public Class IntroForm
 
 		Dim BinaryReader As New IO.BinaryReader(IO.File.OpenRead(AppRoot & "res\audio\crdintro.zsa"))
 		RawAudio = BinaryReader.ReadBytes(BinaryReader.BaseStream.Length)
+		BinaryReader.Close()
 
 		Dim MS As New IO.MemoryStream(RawAudio, 0, RawAudio.Length)
 		MyMusic = New NAudio.Wave.WaveOut
@@ -85,6 +88,7 @@ Public Class IntroForm
 		Dim BaseStream As New IO.MemoryStream(RawBytes)
 
 		WFReader = New NAudio.Wave.WaveFileReader(BaseStream)
+		GrafReader = New NAudio.Wave.WaveFileReader(New IO.MemoryStream(RawBytes))
 
 
 		' LoopStream makes playback repeat; it is converted to PCM and block-aligned before
@@ -210,7 +214,7 @@ Public Class IntroForm
 				SetCircleSizes()
 			End If
 
-			bytesRead = WFReader.Read(CurrentBuffer, 0, BytesPerSample)
+			bytesRead = GrafReader.Read(CurrentBuffer, 0, BytesPerSample)
 
 			' Values are read as 16-bit, two bytes apart; only the newest 32 are kept.
 			For index As Integer = 0 To bytesRead - 1 Step 2
@@ -319,7 +323,7 @@ Public Class IntroForm
 		Dim RowBuffer As Single = 0
 		'Draw Text
 		For Each IC As IntroClass In RowCol
-			If IC.Location.Y + Offy >= -IC.Size.Height AndAlso IC.Location.X + Offy <= Height Then
+			If IC.Location.Y + Offy >= -IC.Size.Height AndAlso IC.Location.Y + Offy <= Height Then
 				e.Graphics.DrawImage(IC.Image, New PointF(IC.Location.X + (Width / 2), IC.Location.Y + Offy))
 			End If
 			' Ends as the bottom of the lowest row, the full credits height.
@@ -349,7 +353,7 @@ Public Class IntroForm
 		Next
 
 		' Once past every row, restart from the bottom and mark the credits as watched.
-		If Math.Abs(Offy) > RowBuffer Then
+		If Offy < -RowBuffer Then
 			Offy = Height
 			SeenAll = True
 		End If
@@ -380,6 +384,7 @@ Public Class IntroForm
 			WFReader.Dispose()
 			WFReader = Nothing
 		End If
+		If GrafReader IsNot Nothing Then GrafReader.Dispose()
 	End Sub
 
 	Private Sub StartSeq(ByVal Sender As Object, ByVal e As System.EventArgs)
@@ -418,6 +423,7 @@ Public Class IntroForm
 			RowCol.Add(NewCircles)
 		Next
 		RefReg = New Rectangle(LastLeft + Width / 2, 0, LastRight - LastLeft, Height)
+		G.Dispose()
 	End Sub
 
 	Private Sub QuitForm(ByVal sender As Object, ByVal e As System.Windows.Forms.PreviewKeyDownEventArgs) Handles Me.PreviewKeyDown
