@@ -73,14 +73,15 @@ Public Class StartUpForm
         ' The lock keys choose the display only when SpecialKeys reports an admin. Scroll Lock
         ' forces fixed 1920x1080 bounds at (960, 540) without saving anything. Otherwise Caps Lock
         ' and Num Lock choose screen index 2 (neither on), 0 (Num only), 1 (Caps only) or 3
-        ' (both). The four branches cover every combination, so one of them always runs.
+        ' (both), or the last screen where there are fewer. The four branches cover every
+        ' combination, so one of them always runs.
         If IsAdmin Then
             If My.Computer.Keyboard.ScrollLock Then
                 AppBounds = New Rectangle(960, 540, 1920, 1080)
             ElseIf Not My.Computer.Keyboard.CapsLock And Not My.Computer.Keyboard.NumLock Then
                 ' The chosen index is saved and read back, so later starts by non-admins open on
                 ' the same screen. The index must be below Screen.AllScreens.Length.
-                MySetting("Startup Screen", 0) = 2
+                MySetting("Startup Screen", 0) = Math.Min(2, Screen.AllScreens.Length - 1)
                 AppScreen = CInt(MySetting("Startup Screen", 0))
                 AppBounds = Screen.AllScreens(AppScreen).Bounds
             ElseIf Not My.Computer.Keyboard.CapsLock And My.Computer.Keyboard.NumLock Then
@@ -88,11 +89,11 @@ Public Class StartUpForm
                 AppScreen = CInt(MySetting("Startup Screen", 0))
                 AppBounds = Screen.AllScreens(AppScreen).Bounds
             ElseIf My.Computer.Keyboard.CapsLock And Not My.Computer.Keyboard.NumLock Then
-                MySetting("Startup Screen", 0) = 1
+                MySetting("Startup Screen", 0) = Math.Min(1, Screen.AllScreens.Length - 1)
                 AppScreen = CInt(MySetting("Startup Screen", 0))
                 AppBounds = Screen.AllScreens(AppScreen).Bounds
             ElseIf My.Computer.Keyboard.CapsLock And My.Computer.Keyboard.NumLock Then
-                MySetting("Startup Screen", 0) = 3
+                MySetting("Startup Screen", 0) = Math.Min(3, Screen.AllScreens.Length - 1)
                 AppScreen = CInt(MySetting("Startup Screen", 0))
                 AppBounds = Screen.AllScreens(AppScreen).Bounds
             End If
@@ -294,6 +295,7 @@ Public Class StartUpForm
         UpdateProgress()
         Tbmp.Dispose()
         UpdateProgress()
+        G.Dispose()
 
     End Sub
 
@@ -1389,7 +1391,7 @@ Public Class StartUpForm
         UpdateProgress()
         BtnSave4 = New ZsButton("Save", "okay", False, _
                                 New Rectangle(1155, 740, 140, 140), New Rectangle(0, 0, 840, 280), _
-                                New Rectangle() {New Rectangle(1175, 720, 100, 100)}, New String() {"e"}, _
+                                New Rectangle() {New Rectangle(1175, 760, 100, 100)}, New String() {"e"}, _
                                       TrText(40), "", Nothing, "Impact", 18, Nothing)
         UpdateProgress()
         GuiNewUser4.GuiButtons.Add(BtnPrevious4)
@@ -2192,6 +2194,7 @@ Public Class StartUpForm
         UpdateProgress()
         Guis.Add(GuiMatchObjectsGame)
         UpdateProgress()
+        ObjBmp.Dispose()
         ObjBmp = Image.FromFile(GdiPath(AppRoot & "res\matchobject.zsf"))
         UpdateProgress()
         ' ReDim without Preserve clears the table, and all 100 cells are set again below.
@@ -2357,6 +2360,7 @@ Public Class StartUpForm
             GuiCatchNumbersGame.GuiButtons.Add(BtnFlyingObjects(FO))
             UpdateProgress()
         Next FO
+        ObjBmp.Dispose()
         ProcessTimer = Now() - LastTimer
         Console.WriteLine(vbNewLine & "GuiCatchNumbersGame: " & ProcessTimer.TotalMilliseconds.ToString("0.0000").Replace(",", ".") & vbNewLine)
 
@@ -2413,7 +2417,7 @@ Public Class StartUpForm
                                      New Rectangle(52, 505, 70, 70), New Rectangle(0, 0, 420, 140), _
                                      New Rectangle() {New Rectangle(57, 510, 20, 20), New Rectangle(97, 510, 20, 20), _
                                                       New Rectangle(57, 550, 20, 20), New Rectangle(97, 550, 20, 20), _
-                                                      New Rectangle(67, 510, 40, 60), New Rectangle(57, 550, 60, 40)}, _
+                                                      New Rectangle(67, 510, 40, 60), New Rectangle(57, 520, 60, 40)}, _
                                       New String() {"e", "e", "e", "e", "r", "r"}, "", "F5", New Rectangle(10, 15, 50, 25), "Arial", 18, Brushes.Black)
         UpdateProgress()
         BtnComboKey.AddText(TrText(369), "Arial Narrow", 10, Brushes.Gray, New Rectangle(10, 40, 50, 20), True, False, False, Graphic.TextScramble.Plain, False)
