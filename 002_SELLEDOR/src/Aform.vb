@@ -6,9 +6,10 @@ Public Class Aform
     End Sub
 
     Public Sub AddBmp(ByVal image As Bitmap, ByVal loc As Rectangle)
-        ' CreateGraphics returns a new Graphics each call, so it is disposed right after
-        ' drawing.
-        Dim theGraphics As Graphics = Me.CreateGraphics()
+        ' The image is drawn on the form's background picture, so the repaint below shows it and
+        ' later repaints keep it.
+        If Me.BackgroundImage Is Nothing Then Me.BackgroundImage = New Bitmap(Me.ClientSize.Width, Me.ClientSize.Height)
+        Dim theGraphics As Graphics = Graphics.FromImage(Me.BackgroundImage)
         theGraphics.DrawImage(image, loc)
         theGraphics.Dispose()
         Me.Refresh()

@@ -218,10 +218,10 @@ Public Class ZsButton
         Dim TBmp As Bitmap
         RaiseEvent ButtonProgrssChanged(Nothing, Nothing)
         ' A CaptionBounds left at Nothing compares equal to the empty rectangle, so the caption
-        ' area falls back to the whole button.
+        ' area falls back to the whole button, in layout units as the drawing below scales them.
         If CaptionBounds = Nothing Then
             RaiseEvent ButtonProgrssChanged(Nothing, Nothing)
-            CaptionBounds = New Rectangle(0, 0, TBounds.Width * AppScale.Width, TBounds.Height * AppScale.Height)
+            CaptionBounds = New Rectangle(0, 0, TBounds.Width, TBounds.Height)
             RaiseEvent ButtonProgrssChanged(Nothing, Nothing)
         End If
         ' Transparent overlay holding only the caption. It is drawn once and then stamped onto
@@ -790,8 +790,10 @@ Public Class ZsButton
         If spText <> "" Then
             ' Text is centred on the sprite. A sprite 120 wide with text 40 wide puts the text at
             ' x = 40.
-            S = G.MeasureString(spText, New Font(spFontFamily, spFontSize * AppScale.Width))
-            G.DrawString(spText, New Font(spFontFamily, spFontSize * AppScale.Width), spBrush, New Point((SpriteFlipped.Width - S.Width) / 2, (SpriteFlipped.Height - S.Height) / 2))
+            Using SpriteFont As New Font(spFontFamily, spFontSize * AppScale.Width)
+                S = G.MeasureString(spText, SpriteFont)
+                G.DrawString(spText, SpriteFont, spBrush, New Point((SpriteFlipped.Width - S.Width) / 2, (SpriteFlipped.Height - S.Height) / 2))
+            End Using
         End If
         ' Objects is indexed by the ID, so any ID of 0 or more must exist there. The object is
         ' scaled by AppScale and centred. A size of 50 × 50 at scale 2 on a 200 wide sprite is
@@ -1043,7 +1045,7 @@ Public Class ZsButton
             End If
             S = G.MeasureString(Caption, New Font(CaptionFontFamily, CaptionSize * AppScale.Width))
             RaiseEvent ButtonProgrssChanged(Nothing, Nothing)
-            G.DrawString(Caption, New Font(CaptionFontFamily, CaptionSize * AppScale.Width), CaptionBrush, New Point(TBounds.X * AppScale.Width + (TBounds.Width * AppScale.Width - S.Width) / 2, TBounds.Y * AppScale.Height + (TBounds.Height * AppScale.Height - S.Height) / 2))
+            G.DrawString(Caption, New Font(CaptionFontFamily, CaptionSize * AppScale.Width), CaptionBrush, New Point((TBounds.Width * AppScale.Width - S.Width) / 2, (TBounds.Height * AppScale.Height - S.Height) / 2))
             RaiseEvent ButtonProgrssChanged(Nothing, Nothing)
         End If
         G.Dispose()
@@ -1287,7 +1289,9 @@ Public Class ZsButton
             If T.ToRender = True Then
                 ' Rendered texts fill their scaled Bounds through Graphic.RenderText. FontSize and
                 ' RightAlign are not used on this path.
-                G.DrawImage(Graphic.RenderText(T.Text, T.Bounds.Width * AppScale.Width, T.Bounds.Height * AppScale.Height, T.FontFamily, T.FontBrush, T.DrawLines, T.Scrambling), New Point(T.Bounds.X * AppScale.Width, T.Bounds.Y * AppScale.Height))
+                Using Rendered As Bitmap = Graphic.RenderText(T.Text, T.Bounds.Width * AppScale.Width, T.Bounds.Height * AppScale.Height, T.FontFamily, T.FontBrush, T.DrawLines, T.Scrambling)
+                    G.DrawImage(Rendered, New Point(T.Bounds.X * AppScale.Width, T.Bounds.Y * AppScale.Height))
+                End Using
             Else
                 S = G.MeasureString(T.Text, New Font(T.FontFamily, T.FontSize * AppScale.Width))
                 ' Right-aligned text ends at the right edge of Bounds and is not clamped, so text
@@ -1306,7 +1310,9 @@ Public Class ZsButton
         G = Graphics.FromImage(TextedEnabled)
         For Each T As AdditionalTextStructure In AdditionalTexts
             If T.ToRender = True Then
-                G.DrawImage(Graphic.RenderText(T.Text, T.Bounds.Width * AppScale.Width, T.Bounds.Height * AppScale.Height, T.FontFamily, T.FontBrush, T.DrawLines, T.Scrambling), New Point(T.Bounds.X * AppScale.Width, T.Bounds.Y * AppScale.Height))
+                Using Rendered As Bitmap = Graphic.RenderText(T.Text, T.Bounds.Width * AppScale.Width, T.Bounds.Height * AppScale.Height, T.FontFamily, T.FontBrush, T.DrawLines, T.Scrambling)
+                    G.DrawImage(Rendered, New Point(T.Bounds.X * AppScale.Width, T.Bounds.Y * AppScale.Height))
+                End Using
             Else
                 S = G.MeasureString(T.Text, New Font(T.FontFamily, T.FontSize * AppScale.Width))
                 If T.RightAlign = True Then
@@ -1320,7 +1326,9 @@ Public Class ZsButton
         G = Graphics.FromImage(TextedHovered)
         For Each T As AdditionalTextStructure In AdditionalTexts
             If T.ToRender = True Then
-                G.DrawImage(Graphic.RenderText(T.Text, T.Bounds.Width * AppScale.Width, T.Bounds.Height * AppScale.Height, T.FontFamily, T.FontBrush, T.DrawLines, T.Scrambling), New Point(T.Bounds.X * AppScale.Width, T.Bounds.Y * AppScale.Height))
+                Using Rendered As Bitmap = Graphic.RenderText(T.Text, T.Bounds.Width * AppScale.Width, T.Bounds.Height * AppScale.Height, T.FontFamily, T.FontBrush, T.DrawLines, T.Scrambling)
+                    G.DrawImage(Rendered, New Point(T.Bounds.X * AppScale.Width, T.Bounds.Y * AppScale.Height))
+                End Using
             Else
                 S = G.MeasureString(T.Text, New Font(T.FontFamily, T.FontSize * AppScale.Width))
                 If T.RightAlign = True Then
