@@ -78,8 +78,8 @@ Partial Public Class AppForm
                                          (Button.Path IsNot Nothing AndAlso Button.Path.IsVisible(e.Location))))) Then
 
 
-                                Cursor = Cursors.Arrow
-                                CursorHanded = False
+                                ' A button hovered earlier in this pass keeps the hand.
+                                If HoverCount = False Then Cursor = Cursors.Arrow : CursorHanded = False
                                 CursorCrossed = False
                                 Button.Hovered = False
 
@@ -366,9 +366,9 @@ Partial Public Class AppForm
                 G = 0
                 B = 0
             End If
-            TimerPen = New Pen(New SolidBrush(Color.FromArgb(255, R, G, B)), 5 * AppScale.Height)
+            TimerPen = New Pen(Color.FromArgb(255, R, G, B), 5 * AppScale.Height)
         Else
-            TimerPen = New Pen(New SolidBrush(Color.FromArgb(240, 255, 255, 255)), 5 * AppScale.Height)
+            TimerPen = New Pen(Color.FromArgb(240, 255, 255, 255), 5 * AppScale.Height)
         End If
 
         ' Shows minutes:seconds.milliseconds, e.g. 75250 ms gives "01:15.250". Minutes are not

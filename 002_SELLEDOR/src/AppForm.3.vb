@@ -20,10 +20,12 @@ Partial Public Class AppForm
                 e.Graphics.DrawImage(BgOpening, New Point(0, 0))
 
                 If GreetingMessage <> "" Then
-                    e.Graphics.DrawString(GreetingMessage, _
-            New Font("Courier New", 18 * AppScale.Width, FontStyle.Bold),
+                    Using GreetingFont As New Font("Courier New", 18 * AppScale.Width, FontStyle.Bold)
+                        e.Graphics.DrawString(GreetingMessage, _
+            GreetingFont,
             Brushes.White, _
             New Point(510 * AppScale.Width + (900 * AppScale.Width - GreetingMessageSize.Width) / 2, 720 * AppScale.Height + (50 * AppScale.Height - GreetingMessageSize.Height) / 2))
+                    End Using
                 End If
 
                 If LogoVisible Then
@@ -242,15 +244,15 @@ Partial Public Class AppForm
                 Dim t2 As Integer = 0
                 Dim t3 As Integer = 0
 
-                If tmpLong > 86400 Then
+                If tmpLong >= 86400 Then
                     t1 = Int(tmpLong / 86400)
                     tmpLong -= t1 * 86400
                 End If
-                If tmpLong > 3600 Then
+                If tmpLong >= 3600 Then
                     t2 = Int(tmpLong / 3600)
                     tmpLong -= t2 * 3600
                 End If
-                If tmpLong > 60 Then
+                If tmpLong >= 60 Then
                     t3 = Int(tmpLong / 60)
                     tmpLong -= t3 * 60
                 End If
@@ -330,6 +332,7 @@ Partial Public Class AppForm
 
 
                 For i = 2 To Files.Length - 1
+                    .BackgroundImage.Dispose()
                     .BackgroundImage = Image.FromFile(GdiPath(AppRoot & Files(i)))
 
                     If InStr(Files(i), "_mesaj") > 0 Then
@@ -360,6 +363,7 @@ Partial Public Class AppForm
                     WaitMS(10)
                 Next
 
+                .BackgroundImage.Dispose()
                 .Dispose()
 
             End With

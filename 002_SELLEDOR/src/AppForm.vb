@@ -240,7 +240,9 @@ Partial Public Class AppForm
             Application.DoEvents()
         End While
         G = Graphics.FromImage(LogoAnim.LogoFrames(0))
-        GreetingMessageSize = G.MeasureString(TrText(0), New Font("Courier New", 18 * AppScale.Width, FontStyle.Bold))
+        Using GreetingFont As New Font("Courier New", 18 * AppScale.Width, FontStyle.Bold)
+            GreetingMessageSize = G.MeasureString(TrText(0), GreetingFont)
+        End Using
         G.Dispose()
         ' Type one more character per step. Random.Next excludes the upper bound, so each delay is
         ' 40 to 159 ms.

@@ -220,7 +220,9 @@ Partial Public Class AppForm
         Dim StartX = (3840 - MyGfxSize.Width) / 2
 
         MyG.DrawString(MyName, MyF, Brushes.DarkBlue, New PointF(StartX, 700))
-        MyG.DrawString(MyDate.ToString("dd.MM.yyyy"), New Font("Arial", 60), Brushes.Black, New Point(280, 1750))
+        Using DateFont As New Font("Arial", 60)
+            MyG.DrawString(MyDate.ToString("dd.MM.yyyy"), DateFont, Brushes.Black, New Point(280, 1750))
+        End Using
 
         Dim MyC As New CertForm
         MyC.BackgroundImage = PrintArea

@@ -470,7 +470,7 @@ Public Module Dictionary
         RaiseEvent DictionaryProgressChanged(Nothing, Nothing)
         TrText(189) = "2. Kur ödülü"
         RaiseEvent DictionaryProgressChanged(Nothing, Nothing)
-        TrText(190) = "Etap 15-2"
+        TrText(190) = "Etap 15-1"
         RaiseEvent DictionaryProgressChanged(Nothing, Nothing)
         TrText(191) = "Etap 15-3"
         RaiseEvent DictionaryProgressChanged(Nothing, Nothing)
@@ -478,7 +478,7 @@ Public Module Dictionary
         RaiseEvent DictionaryProgressChanged(Nothing, Nothing)
         TrText(193) = "Etap 15-5"
         RaiseEvent DictionaryProgressChanged(Nothing, Nothing)
-        TrText(194) = "Etap 15-1"
+        TrText(194) = "Etap 15-2"
         RaiseEvent DictionaryProgressChanged(Nothing, Nothing)
         TrText(195) = "15. Etap ödülü"
         RaiseEvent DictionaryProgressChanged(Nothing, Nothing)

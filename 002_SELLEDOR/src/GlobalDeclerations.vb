@@ -156,7 +156,7 @@ Module GlobalDeclerations
     Return (Int(Ms / 60000)).ToString("00") & ":" & (Int((Ms Mod 60000) / 1000)).ToString("00") & "." & (Ms Mod 1000).ToString("000")
   End Function
   Public Function MS2Time(ByVal Ms As Int64) As String
-    Ms /= 1000
+    Ms \= 1000
     Return (Int(Ms / 3600)).ToString("00") & ":" & (Int((Ms Mod 3600) / 60)).ToString("00") & ":" & (Ms Mod 60).ToString("00")
   End Function
 

@@ -207,7 +207,10 @@ Public Module LogoAnim
         Grp = Graphics.FromImage(t)
 
         RaiseEvent FrameProgressChanged(Nothing, Nothing)
-        Grp.DrawImage(My.Resources.zekalogoparts, New RectangleF(0, 0, Gr.Destination.Width, Gr.Destination.Height), Gr.Source, GraphicsUnit.Pixel)
+        ' Each read of the resource makes a new bitmap, so this one is released once drawn.
+        Using Parts As Bitmap = My.Resources.zekalogoparts
+            Grp.DrawImage(Parts, New RectangleF(0, 0, Gr.Destination.Width, Gr.Destination.Height), Gr.Source, GraphicsUnit.Pixel)
+        End Using
 
         RaiseEvent FrameProgressChanged(Nothing, Nothing)
         Grp.Dispose()

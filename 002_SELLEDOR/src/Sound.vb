@@ -128,6 +128,7 @@ Public Class Sound
 
     Public Sub StopBg()
         My.Computer.Audio.Stop()
+        AudioOnPlay = False
     End Sub
 
     Public Sub PauseMusic(ByVal filename As String, ByVal channel As Integer)
@@ -259,8 +260,8 @@ Public Class Sound
             If AudioOn = False Then
                 My.Computer.Audio.Stop()
             ElseIf AudioOnPlay = True Then
-                ' No play mode is passed here, unlike PlayBg, which asks for a background loop.
-                My.Computer.Audio.Play(NowPlaying)
+                ' A background loop, as PlayBg asks for.
+                My.Computer.Audio.Play(NowPlaying, AudioPlayMode.BackgroundLoop)
             End If
         End Set
     End Property
