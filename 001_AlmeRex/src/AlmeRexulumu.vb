@@ -10,9 +10,10 @@ Public Class AlmeRexulumu
     Public rsc() As Byte
     Private Sub FormStarter(sender As Object, e As EventArgs) Handles MyBase.Load
         SetTargetFiles()
-        ' For a saved "C:\Games\SELLEDOR\", this gives "C:\Games" and then "C:\Games\SELLEDOR". Replace is
-        ' case-sensitive and removes every occurrence, not only the last one.
-        KurPath.Text = Setting.MySetting("Install Path", Environment.GetEnvironmentVariable("ProgramFiles") & "\SELLEDOR\").Replace("\SELLEDOR\", "") & "\SELLEDOR"
+        ' For a saved "C:\Games\SELLEDOR\", this gives "C:\Games" and then "C:\Games\SELLEDOR". Only a
+        ' trailing "\SELLEDOR\" is taken off (case-sensitive); one higher up the path stays.
+        Dim Saved As String = Setting.MySetting("Install Path", Environment.GetEnvironmentVariable("ProgramFiles") & "\SELLEDOR\")
+        KurPath.Text = If(Saved.EndsWith("\SELLEDOR\"), Saved.Substring(0, Saved.Length - 10), Saved) & "\SELLEDOR"
     End Sub
     Private MyPath As String
     Private Sub SetTargetFiles()

@@ -666,6 +666,7 @@ Public Class NewUser
         LoginNameText.Enabled = False
 
         If LoginNameText.Text.Length < 4 Then
+            LoginNameText.Enabled = True
             LoginNameText.Focus()
 
         ElseIf PasswordText.Text.Length < 4 Then
