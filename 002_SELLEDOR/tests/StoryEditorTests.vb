@@ -34,9 +34,10 @@ Public Class StoryEditorTests
         Assert.Equal(Enumerable.Range(0, 10).Select(Function(i) "Soru " & i), Saved.Rows.Cast(Of Data.DataRow)().Select(Function(R) CStr(R(8))))
         Assert.Equal(Enumerable.Range(0, 10).Select(Function(i) i Mod 2 = 0), Saved.Rows.Cast(Of Data.DataRow)().Select(Function(R) CBool(R(9))))
         Assert.Equal("TASLAK Deneme", Saved.Rows(0)(1))
-        ' Saved again as it stands, the story keeps its ten questions.
+        ' A question changed and saved again is that question changed, not one more.
+        Boxes(0).Text = "Soru 0 değişti"
         Editor.btSave.PerformClick()
-        Assert.Equal(10, SELLEDOR.Database.Retrieve("dbo.GetStory N'editor1',N'parola',N'TR'," & StoryID).Rows.Count)
+        Assert.Equal("Soru 0 değişti", SELLEDOR.Database.Retrieve("dbo.GetStory N'editor1',N'parola',N'TR'," & StoryID).Rows(0)(8))
 
         ' Loading another story and then this one from the list fills the fields back.
         Editor.btNew.PerformClick()
