@@ -45,7 +45,6 @@ Partial Public Class AppForm
         Dim StoryLPM As Long
         Dim StorySPM As Long
         Dim StoryWPM As Long
-        Dim StoryComprehension As Integer
         Dim StoryComprehensionStars As Integer
         Dim StoryReadingStars As Integer
         Dim StoryOverAllStars As Integer
@@ -277,7 +276,6 @@ Partial Public Class AppForm
         StoryLPM = AppStory.LPM
         StorySPM = AppStory.SPM
         StoryWPM = AppStory.WPM
-        StoryComprehension = AppStory.Comprehension
         StoryComprehensionStars = AppStory.ComprehensionStars
         StoryReadingStars = AppStory.ReadingStars
         StoryOverAllStars = AppStory.OverAllStars

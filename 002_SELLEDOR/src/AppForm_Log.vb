@@ -273,7 +273,6 @@ Partial Public Class AppForm
                         Dim LPM As Long = AppStory.LPM
                         Dim SPM As Long = AppStory.SPM
                         Dim WPM As Long = AppStory.WPM
-                        Dim Comprehension As Integer = AppStory.Comprehension
                         Dim ComprehensionStars As Integer = AppStory.ComprehensionStars
                         Dim ReadingStars As Integer = AppStory.ReadingStars
                         Dim OverAllStars As Integer = AppStory.OverAllStars

@@ -115,19 +115,19 @@ Public Class Gui
             Else
                 ' Text bounds are kept in design units and scaled here at draw time. The font size
                 ' uses the width factor.
-                Dim TextFont As New Font(T.FontFamily, T.FontSize * AppScale.Width)
-                S = G.MeasureString(T.Text, TextFont)
-                If T.RightAlign = True Then
-                    ' The text ends at (X + Width) scaled. With the numbers below, that is 150 -
-                    ' 40 = 110.
-                    G.DrawString(T.Text, TextFont, T.FontBrush, New Point(CInt((T.Bounds.X + T.Bounds.Width) * AppScale.Width - S.Width), CInt((T.Bounds.Y * AppScale.Height) + (((T.Bounds.Height * AppScale.Height) - S.Height) / 2))))
-                Else
-                    ' Horizontal centring is clamped at zero, so text wider than its bounds starts
-                    ' at the left edge; vertical centring is not clamped. Example: X 100, width
-                    ' 200, scale 0.5 and a text 40 wide gives 50 + (100 - 40) / 2 = 80.
-                    G.DrawString(T.Text, TextFont, T.FontBrush, New Point(CInt((T.Bounds.X * AppScale.Width) + Math.Max(0, ((T.Bounds.Width * AppScale.Width) - S.Width) / 2)), CInt((T.Bounds.Y * AppScale.Height) + (((T.Bounds.Height * AppScale.Height) - S.Height) / 2))))
-                End If
-                TextFont.Dispose()
+                Using TextFont As New Font(T.FontFamily, T.FontSize * AppScale.Width)
+                    S = G.MeasureString(T.Text, TextFont)
+                    If T.RightAlign = True Then
+                        ' The text ends at (X + Width) scaled. With the numbers below, that is 150 -
+                        ' 40 = 110.
+                        G.DrawString(T.Text, TextFont, T.FontBrush, New Point(CInt((T.Bounds.X + T.Bounds.Width) * AppScale.Width - S.Width), CInt((T.Bounds.Y * AppScale.Height) + (((T.Bounds.Height * AppScale.Height) - S.Height) / 2))))
+                    Else
+                        ' Horizontal centring is clamped at zero, so text wider than its bounds starts
+                        ' at the left edge; vertical centring is not clamped. Example: X 100, width
+                        ' 200, scale 0.5 and a text 40 wide gives 50 + (100 - 40) / 2 = 80.
+                        G.DrawString(T.Text, TextFont, T.FontBrush, New Point(CInt((T.Bounds.X * AppScale.Width) + Math.Max(0, ((T.Bounds.Width * AppScale.Width) - S.Width) / 2)), CInt((T.Bounds.Y * AppScale.Height) + (((T.Bounds.Height * AppScale.Height) - S.Height) / 2))))
+                    End If
+                End Using
             End If
         Next
         G.Dispose()
