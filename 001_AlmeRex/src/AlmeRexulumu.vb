@@ -227,10 +227,7 @@ Public Class AlmeRexulumu
 
     End Sub
 
-    ''' <summary>
-    ''' Despite its name, this handles Button2 ("İlerle").
-    ''' </summary>
-    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button2.Click
+    Private Sub Button2_Click(sender As Object, e As EventArgs) Handles Button2.Click
 
         ' Locks the folder picker and the exit button so the path cannot change and End cannot run
         ' while files are being written.
@@ -249,16 +246,14 @@ Public Class AlmeRexulumu
             IO.Directory.CreateDirectory(AppRoot & "\res\audio")
         End If
 
-        Dim Pth As String = ""
-        Dim i As Integer = 0
         ' This bound must match the first dimension of TFiles and PB.Maximum.
-        For i = 0 To 98
+        For i As Integer = 0 To 98
             ' Only row 0 has the same text in both columns, so SELLEDOR.exe is the only file written
             ' to the desktop and every other row goes under AppRoot. CheckBox1 is not read here.
             If TFiles(i, 0) = TFiles(i, 1) Then
-                Pth = GetResource(TFiles(i, 1), FileIO.SpecialDirectories.Desktop & "\" & TFiles(i, 0))
+                GetResource(TFiles(i, 1), FileIO.SpecialDirectories.Desktop & "\" & TFiles(i, 0))
             Else
-                Pth = GetResource(TFiles(i, 1), AppRoot & "\" & TFiles(i, 0))
+                GetResource(TFiles(i, 1), AppRoot & "\" & TFiles(i, 0))
             End If
 
             ' PB.Maximum is 98, the last index, so the bar is full when the loop ends.
@@ -290,7 +285,7 @@ Public Class AlmeRexulumu
     ''' <summary>
     ''' End terminates the program at once rather than closing the form normally.
     ''' </summary>
-    Private Sub Button1_Click_1(sender As Object, e As EventArgs) Handles Button1.Click
+    Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
         End
     End Sub
 
@@ -315,7 +310,7 @@ Public Class AlmeRexulumu
         tS = tS.Replace("<s>", "")
         tS = tS.Replace("</s>", "")
 
-        Dim lengthA As Long = CLng(Val(tS))
+        Dim Offset As Long = CLng(Val(tS))
 
         Dim tL As String = Mid(tmp, InStr(tmp, "<l>"))
         ' The same +4 slicing as for s; the example entry gives 300.
@@ -324,15 +319,15 @@ Public Class AlmeRexulumu
         tL = tL.Replace("<l>", "")
         tL = tL.Replace("</l>", "")
 
-        Dim lengthB As Long = CLng(Val(tL))
+        Dim Length As Long = CLng(Val(tL))
 
-        ' The upper bound is lengthB - 1, which gives exactly lengthB bytes. A length of 0 gives
+        ' The upper bound is Length - 1, which gives exactly Length bytes. A length of 0 gives
         ' an empty array and an empty file.
-        Dim Bytes(CInt(lengthB - 1)) As Byte
+        Dim Bytes(CInt(Length - 1)) As Byte
 
         ' Throws if offset plus length runs past the end of rsc. For the example entry, bytes 1024
         ' to 1323 are copied.
-        Array.Copy(rsc, lengthA, Bytes, 0L, lengthB)
+        Array.Copy(rsc, Offset, Bytes, 0L, Length)
 
         'use created Bytes() as original file
 

@@ -91,7 +91,6 @@ Public Module Database
 
         Dim SearchStr As String = ""
         Dim SearchPos As Long = 0
-        Dim TmpWs As String = ""
         Dim Rows As Integer = 0
         Dim Cols As Integer = 0
         Dim TmpRowStr As String = ""
