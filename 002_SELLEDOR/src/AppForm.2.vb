@@ -32,9 +32,7 @@ Partial Public Class AppForm
 
             Dim DoneWithSearch As Boolean = False
             Dim SearchResult As String = ""
-            Dim ButtonFound As Boolean = False
             Dim ScreenSearchResult As String = ""
-            Dim GuiFound As Boolean = False
             Dim HoverCount As Boolean = False
 
             For Each Gui In GlobalDeclerations.Guis
@@ -44,7 +42,6 @@ Partial Public Class AppForm
                     ' Region is used without a null check, so every visible GUI needs one. A later
                     ' GUI in the list overrides an earlier one.
                     If Gui.Enabled = True AndAlso Gui.Region.IsVisible(e.Location) Then
-                        GuiFound = True
                         ScreenSearchResult = Gui.Explanation
                     End If
 

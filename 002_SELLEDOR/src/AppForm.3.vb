@@ -281,13 +281,11 @@ Partial Public Class AppForm
 
         If cnt > 0 Then
             Dim Files(cnt - 1) As String
-            Dim sLen As String = ""
             cnt = 0
 
             For i = 0 To FileList.Rows.Count - 1
                 If FileList.Rows(i)(1) = SPID And Microsoft.VisualBasic.Right(FileList.Rows(i)(2), 4) <> ".avi" Then
                     Files(cnt) = FileList.Rows(i)(2)
-                    sLen = Microsoft.VisualBasic.Right(FileList.Rows(i)(2), 7)
                     cnt += 1
                 End If
 
@@ -302,7 +300,6 @@ Partial Public Class AppForm
 
             Dim f As New SponsorForm
 
-            Dim next_ As Boolean = False
             Dim tStr As String = ""
 
             With f
@@ -349,13 +346,13 @@ Partial Public Class AppForm
                             wTime = 5000
                         End If
 
-                        next_ = WaitMS(wTime)
+                        WaitMS(wTime)
                     End If
 
                 Next
 
                 If vidFile <> "" Then
-                    Dim v As Boolean = .PlayVideo(AppRoot & vidFile)
+                    .PlayVideo(AppRoot & vidFile)
                 End If
 
                 For i = 1 To 0 Step -0.1

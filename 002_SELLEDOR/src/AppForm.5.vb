@@ -139,7 +139,6 @@ Partial Public Class AppForm
             .Clear(Color.FromArgb(0, 0, 0, 0))
 
             Dim HiV As Long = 0
-            Dim LoV As Long = 1000000
             Dim LenV As Long = Len(PrRead)
             Dim vFact As Single = 1.0F
             ' Spreads the samples over the full width. For example, 10 samples give 1800/9 = 200
@@ -148,7 +147,6 @@ Partial Public Class AppForm
             Dim hFact As Single = 1800 / (LenV - 1)
             For CalcCnt As Long = 1 To LenV
                 HiV = Max(HiV, AscW(Mid(PrRead, CInt(CalcCnt), 1)))
-                LoV = Min(LoV, AscW(Mid(PrRead, CInt(CalcCnt), 1)))
             Next
             ' Scales so that the largest sample sits below the top edge. For example, with HiV =
             ' 99, vFact = 540/(100*1.4) ≈ 3.86, and the peak lands at y ≈ 158. The divisors 1.4,
@@ -162,12 +160,10 @@ Partial Public Class AppForm
             Next
 
             HiV = 0
-            LoV = 1000000
             LenV = Len(PrComp)
             hFact = 1800 / (LenV - 1)
             For CalcCnt As Long = 1 To LenV
                 HiV = Max(HiV, AscW(Mid(PrComp, CInt(CalcCnt), 1)))
-                LoV = Min(LoV, AscW(Mid(PrComp, CInt(CalcCnt), 1)))
             Next
             vFact = 540 / ((HiV + 1) * 1.3)
             For CalcCnt As Long = 0 To LenV - 2
@@ -175,12 +171,10 @@ Partial Public Class AppForm
             Next
 
             HiV = 0
-            LoV = 1000000
             LenV = Len(PrAttn)
             hFact = 1800 / (LenV - 1)
             For CalcCnt As Long = 1 To LenV
                 HiV = Max(HiV, AscW(Mid(PrAttn, CInt(CalcCnt), 1)))
-                LoV = Min(LoV, AscW(Mid(PrAttn, CInt(CalcCnt), 1)))
             Next
             vFact = 540 / ((HiV + 1) * 1.2)
             For CalcCnt As Long = 0 To LenV - 2
@@ -188,12 +182,10 @@ Partial Public Class AppForm
             Next
 
             HiV = 0
-            LoV = 1000000
             LenV = Len(PrFocs)
             hFact = 1800 / (LenV - 1)
             For CalcCnt As Long = 1 To LenV
                 HiV = Max(HiV, AscW(Mid(PrFocs, CInt(CalcCnt), 1)))
-                LoV = Min(LoV, AscW(Mid(PrFocs, CInt(CalcCnt), 1)))
             Next
             vFact = 540 / ((HiV + 1) * 1.1)
             For CalcCnt As Long = 0 To LenV - 2

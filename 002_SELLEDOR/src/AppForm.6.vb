@@ -17,22 +17,8 @@ Partial Public Class AppForm
 
     Private Sub StartPopObject(ByVal StageID As String)
         'fonts and colors
-        Dim FontQuestion As String = "Calibri"
-        Dim FontQuestionSize As Single = 24
         Dim FontQuestionBrush As SolidBrush = New SolidBrush(Color.FromArgb(255, 255, 255))
-        Dim FontQuestionRectangle As Rectangle = Nothing
-        Dim FontAnswer As String = "Times New Roman"
-        Dim FontAnswerSize As Single = 18
-        Dim FontAnswerBrush As SolidBrush = New SolidBrush(Color.FromArgb(255, 255, 255))
-        Dim FontResult As String = "Courier New"
-        Dim FontResultSize As Single = 16
-        Dim FontResultBrush As SolidBrush = New SolidBrush(Color.FromArgb(64, 0, 0))
-        Dim FontTitle As String = "Calibri"
         Dim FontTitleBrush As SolidBrush = New SolidBrush(Color.FromArgb(0, 0, 0))
-        Dim FontInfo As String = "Calibri"
-        Dim FontInfoBrush As SolidBrush = New SolidBrush(Color.FromArgb(0, 0, 0))
-        Dim FontReview As SolidBrush = New SolidBrush(Color.FromArgb(0, 0, 0))
-        Dim FadeBackground As SolidBrush = New SolidBrush(Color.FromArgb(0, 0, 0))
 
         Dim FontGoldie As SolidBrush = New SolidBrush(Color.FromArgb(255, 102, 0))
 

@@ -24,8 +24,6 @@ Partial Public Class AppForm
         Dim TimerFontBrush As SolidBrush = New SolidBrush(Color.FromArgb(64, 0, 0))
         Dim InfoFont As String = "Calibri"
         Dim InfoFontBrush As SolidBrush = New SolidBrush(Color.FromArgb(0, 0, 0))
-        Dim QuestionFont As String = "Calibri"
-        Dim QuestionBrush As SolidBrush = New SolidBrush(Color.FromArgb(0, 0, 0))
         Dim ZeroViewBrush As SolidBrush = New SolidBrush(Color.FromArgb(0, 0, 0))
         Dim FirstViewBrush As SolidBrush = New SolidBrush(Color.FromArgb(255, 102, 0))
         Dim ScrambleMode As Graphic.TextScramble = Graphic.TextScramble.Plain

@@ -1,6 +1,5 @@
 #Region "Imports"
 
-Imports Engine.Graphic
 Imports System.Media
 Imports System.Threading
 Imports System.Math

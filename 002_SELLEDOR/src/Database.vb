@@ -58,11 +58,11 @@ Module Database
 
     Dim WebHead As String = If(Environment.GetEnvironmentVariable("SELLEDOR_QUERY_SERVER"), "https://www.vendor.example/ahobquery.asp?")
     Dim I As Int64 = 1
-    Dim CairoPath As String = ""
+    Dim URLToDL As String = ""
     Dim Squery As String = QueryEncoder(Cmd)
     If WebSession = "n/a" Then
-      CairoPath = WebHead & "opt=getsessionid"
-      WebSession = MyWebClient.DownloadString(CairoPath)
+      URLToDL = WebHead & "opt=getsessionid"
+      WebSession = MyWebClient.DownloadString(URLToDL)
       WebSession = Mid(WebSession, InStr(WebSession, "(("))
       WebSession = Mid(WebSession, 1, InStr(WebSession, "))"))
       WebSession = WebSession.Replace("(", "").Replace(")", "")
@@ -70,12 +70,12 @@ Module Database
     End If
     Do
       If I + 999 > Squery.Length Then
-        CairoPath = WebHead & "ssn=" & WebSession & "&opt=execute&cmd=" & Mid(Squery, I)
-        WebString = MyWebClient.DownloadString(CairoPath)
+        URLToDL = WebHead & "ssn=" & WebSession & "&opt=execute&cmd=" & Mid(Squery, I)
+        WebString = MyWebClient.DownloadString(URLToDL)
         Exit Do
       Else
-        CairoPath = WebHead & "ssn=" & WebSession & "&opt=add&cmd=" & Mid(Squery, I, 1000)
-        WebString = MyWebClient.DownloadString(CairoPath)
+        URLToDL = WebHead & "ssn=" & WebSession & "&opt=add&cmd=" & Mid(Squery, I, 1000)
+        WebString = MyWebClient.DownloadString(URLToDL)
       End If
       Application.DoEvents()
       I += 1000

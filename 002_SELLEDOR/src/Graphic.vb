@@ -370,7 +370,7 @@ Public Module Graphic
         End Select
 
 
-        Dim NewWidth As Single = 0.0, minSize As Single = 0, maxSize As Single = 200, Iterations As Integer = 0
+        Dim minSize As Single = 0, maxSize As Single = 200, Iterations As Integer = 0
 
         ' Binary search of the font size between 0 and 200. Taller text lowers the upper bound and
         ' shorter text raises the lower bound.

@@ -224,14 +224,14 @@ Public Module LogoAnim
     ''' square; InHead is never passed here.
     ''' </summary>
     Private Function CornerCalculator(ByVal Gr As GearStructure, ByVal Angle As Single, ByVal ClockWise As Boolean) As PointF()
-        Dim Damn As New PointF(Gr.Destination.X, Gr.Destination.Y)
-        Dim bleh As Single
+        Dim Origin As New PointF(Gr.Destination.X, Gr.Destination.Y)
+        Dim Side As Single
 
         RaiseEvent FrameProgressChanged(Nothing, Nothing)
-        bleh = Gr.Destination.Height
+        Side = Gr.Destination.Height
 
         RaiseEvent FrameProgressChanged(Nothing, Nothing)
-        Dim Hi(0 To 2) As PointF
+        Dim Corners(0 To 2) As PointF
 
         RaiseEvent FrameProgressChanged(Nothing, Nothing)
         If ClockWise = True Then
@@ -240,32 +240,32 @@ Public Module LogoAnim
             ' Each corner lies half a diagonal, h / √2, from the centre. Sin gives x and minus cos
             ' gives y, with y growing downward, so larger angles turn clockwise on screen. At
             ' Angle 0 the upper-left corner at -45 degrees lands on (X, Y).
-            Hi(0) = New PointF(Damn.X + (bleh / 2) + Math.Sin((Math.PI / 180) * (Angle - 45)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2, Damn.Y + (bleh / 2) - Math.Cos((Math.PI / 180) * (Angle - 45)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2)
+            Corners(0) = New PointF(Origin.X + (Side / 2) + Math.Sin((Math.PI / 180) * (Angle - 45)) * (Math.Sqrt(2 * (Side ^ 2))) / 2, Origin.Y + (Side / 2) - Math.Cos((Math.PI / 180) * (Angle - 45)) * (Math.Sqrt(2 * (Side ^ 2))) / 2)
 
             RaiseEvent FrameProgressChanged(Nothing, Nothing)
-            Hi(1) = New PointF(Damn.X + (bleh / 2) + Math.Sin((Math.PI / 180) * (Angle + 45)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2, Damn.Y + (bleh / 2) - Math.Cos((Math.PI / 180) * (Angle + 45)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2)
+            Corners(1) = New PointF(Origin.X + (Side / 2) + Math.Sin((Math.PI / 180) * (Angle + 45)) * (Math.Sqrt(2 * (Side ^ 2))) / 2, Origin.Y + (Side / 2) - Math.Cos((Math.PI / 180) * (Angle + 45)) * (Math.Sqrt(2 * (Side ^ 2))) / 2)
 
             RaiseEvent FrameProgressChanged(Nothing, Nothing)
-            Hi(2) = New PointF(Damn.X + (bleh / 2) + Math.Sin((Math.PI / 180) * (Angle - 135)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2, Damn.Y + (bleh / 2) - Math.Cos((Math.PI / 180) * (Angle - 135)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2)
+            Corners(2) = New PointF(Origin.X + (Side / 2) + Math.Sin((Math.PI / 180) * (Angle - 135)) * (Math.Sqrt(2 * (Side ^ 2))) / 2, Origin.Y + (Side / 2) - Math.Cos((Math.PI / 180) * (Angle - 135)) * (Math.Sqrt(2 * (Side ^ 2))) / 2)
 
             RaiseEvent FrameProgressChanged(Nothing, Nothing)
         Else
 
             RaiseEvent FrameProgressChanged(Nothing, Nothing)
             ' Using 360 - Angle mirrors the angle, so the same corners turn counter-clockwise.
-            Hi(0) = New PointF(Damn.X + (bleh / 2) + Math.Sin((Math.PI / 180) * (360 - Angle - 45)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2, Damn.Y + (bleh / 2) - Math.Cos((Math.PI / 180) * (360 - Angle - 45)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2)
+            Corners(0) = New PointF(Origin.X + (Side / 2) + Math.Sin((Math.PI / 180) * (360 - Angle - 45)) * (Math.Sqrt(2 * (Side ^ 2))) / 2, Origin.Y + (Side / 2) - Math.Cos((Math.PI / 180) * (360 - Angle - 45)) * (Math.Sqrt(2 * (Side ^ 2))) / 2)
 
             RaiseEvent FrameProgressChanged(Nothing, Nothing)
-            Hi(1) = New PointF(Damn.X + (bleh / 2) + Math.Sin((Math.PI / 180) * (360 - Angle + 45)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2, Damn.Y + (bleh / 2) - Math.Cos((Math.PI / 180) * (360 - Angle + 45)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2)
+            Corners(1) = New PointF(Origin.X + (Side / 2) + Math.Sin((Math.PI / 180) * (360 - Angle + 45)) * (Math.Sqrt(2 * (Side ^ 2))) / 2, Origin.Y + (Side / 2) - Math.Cos((Math.PI / 180) * (360 - Angle + 45)) * (Math.Sqrt(2 * (Side ^ 2))) / 2)
 
             RaiseEvent FrameProgressChanged(Nothing, Nothing)
-            Hi(2) = New PointF(Damn.X + (bleh / 2) + Math.Sin((Math.PI / 180) * (360 - Angle - 135)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2, Damn.Y + (bleh / 2) - Math.Cos((Math.PI / 180) * (360 - Angle - 135)) * (Math.Sqrt(2 * (bleh ^ 2))) / 2)
+            Corners(2) = New PointF(Origin.X + (Side / 2) + Math.Sin((Math.PI / 180) * (360 - Angle - 135)) * (Math.Sqrt(2 * (Side ^ 2))) / 2, Origin.Y + (Side / 2) - Math.Cos((Math.PI / 180) * (360 - Angle - 135)) * (Math.Sqrt(2 * (Side ^ 2))) / 2)
 
             RaiseEvent FrameProgressChanged(Nothing, Nothing)
 
         End If
 
-        Return Hi
+        Return Corners
     End Function
     ''' <summary>
     ''' Raised on the thread running CreateFrames. If that is a worker thread, handlers must marshal

@@ -32,16 +32,14 @@ Public Class Sound
         ' "theme3". The same file can then be open on several channels, and every later command
         ' must rebuild this exact alias.
         Dim Start As String = "open " & Chr(34) & GlobalDeclerations.AppRoot & "res\audio\" & FileName & "." & FileExt & Chr(34) & " alias " & FileName & Channel
-        Dim returnval As String
-        returnval = mciSendString(Start, 0, 0, 0)
+        mciSendString(Start, 0, 0, 0)
     End Sub
 
     Private Sub SetVolume(ByVal FileName As String, ByVal Vol As Integer, ByVal Channel As Integer)
         ' Vol arrives already multiplied by the modifier, so it is the final level on the MCI
         ' scale of 0 to 1000.
         Dim Start As String = "setaudio " & FileName & Channel & " volume to " & Vol
-        Dim returnval As String
-        returnval = mciSendString(Start, 0, 0, 0)
+        mciSendString(Start, 0, 0, 0)
     End Sub
 
     Private Sub ArrangeMusicVolume()
@@ -64,33 +62,29 @@ Public Class Sound
 
     Private Sub Play(ByVal FileName As String, ByVal repeat As Boolean, ByVal Channel As Integer)
         Dim Start As String
-        Dim returnval As String
         If repeat = True Then
             Start = "play " & FileName & Channel & " repeat"
-            returnval = mciSendString(Start, 0, 0, 0)
+            mciSendString(Start, 0, 0, 0)
         Else
             Start = "play " & FileName & Channel
-            returnval = mciSendString(Start, 0, 0, 0)
+            mciSendString(Start, 0, 0, 0)
         End If
     End Sub
 
     Private Sub Pause(ByVal FileName As String, ByVal Channel As Integer)
         Dim Start As String = "stop " & FileName & Channel
-        Dim returnval As String
-        returnval = mciSendString(Start, 0, 0, 0)
+        mciSendString(Start, 0, 0, 0)
     End Sub
 
     Private Sub ResumePlay(ByVal FileName As String, ByVal Channel As Integer)
         Dim Start As String = "resume " & FileName & Channel
-        Dim returnval As String
-        returnval = mciSendString(Start, 0, 0, 0)
+        mciSendString(Start, 0, 0, 0)
     End Sub
 
 
     Private Sub Close(ByVal FileName As String, ByVal Channel As Integer)
         Dim Start As String = "close " & FileName & Channel
-        Dim returnval As String
-        returnval = mciSendString(Start, 0, 0, 0)
+        mciSendString(Start, 0, 0, 0)
     End Sub
 
     Public Sub New()

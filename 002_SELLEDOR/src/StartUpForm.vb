@@ -315,7 +315,6 @@ Public Class StartUpForm
         ' of them.
         Dim Trg As New Rectangle(0, 0, 128 * AppScale.Width, 128 * AppScale.Height)
         UpdateProgress()
-        Dim ObjectCount As Integer = 0
         ' The object sheet is a grid of 25 rows by 20 columns of 128-pixel tiles, at least
         ' 2560x3200 pixels. Tiles are stored in Objects by row, so row 3, column 7 is index 67.
         ' The Objects array needs at least 500 entries.
@@ -404,7 +403,6 @@ Public Class StartUpForm
         UpdateProgress()
         ComboBoxFont = New Font("Arial", 19 * AppScale.Height)
         UpdateProgress()
-        Dim tImg As Bitmap = Nothing
         UpdateProgress()
 
         LastTimer = Now()

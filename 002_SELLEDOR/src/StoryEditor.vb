@@ -152,7 +152,7 @@ Partial Public Class StoryEditor
     ''' <summary>
     ''' A double-click toggles the list between a 50 px strip and its 600 px width.
     ''' </summary>
-    Private Sub Splitter1_SplitterMoved(sender As Object, e As EventArgs) Handles Splitter1.DoubleClick
+    Private Sub Splitter1_DoubleClick(sender As Object, e As EventArgs) Handles Splitter1.DoubleClick
         If StoryList.Width > 50 Then
             StoryList.Width = 50
         Else
@@ -221,7 +221,7 @@ Partial Public Class StoryEditor
 
         End Try
     End Sub
-    Private Sub DbStoryText_WheelUp(sender As Object, e As MouseEventArgs) Handles dbStoryText.MouseWheel
+    Private Sub DbStoryText_MouseWheel(sender As Object, e As MouseEventArgs) Handles dbStoryText.MouseWheel
         ' Ctrl+wheel zooms. The step is 1, doubled by Shift and again by Alt (up to 4), and the
         ' size is kept within 8-40 points.
         Dim MoveStep As Integer = 1
