@@ -6,12 +6,12 @@ cd "$(dirname "$0")"
 gcc -shared -fPIC -O2 -o stubs/winmm/libwinmm.so stubs/winmm/winmm.c
 dotnet build stubs/QueryServer/QueryServer.vbproj
 dotnet build AlmeRex/tests/AlmeRex.Tests.vbproj
-dotnet build 002_SELLEDOR/tests/SELLEDOR.Tests.vbproj
+dotnet build SELLEDOR/tests/SELLEDOR.Tests.vbproj
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
 work=$(mktemp -d)
 port=$(python3 -c 'import socket; s = socket.socket(); s.bind(("127.0.0.1", 0)); print(s.getsockname()[1])')
 dotnet stubs/QueryServer/bin/Debug/net10.0/QueryServer.dll --port "$port" --state "$work/state.txt" \
-  --release "$PWD/002_SELLEDOR" > "$work/server.log" 2>&1 &
+  --release "$PWD/SELLEDOR" > "$work/server.log" 2>&1 &
 server=$!
 trap 'kill $server; rm -rf "$work"' EXIT
 until grep -q "Query server" "$work/server.log"; do sleep 0.2; done
@@ -19,7 +19,7 @@ until grep -q "Query server" "$work/server.log"; do sleep 0.2; done
 export HOME="$work" MONO_IOMAP=all LD_LIBRARY_PATH="$PWD/stubs/winmm"
 export SELLEDOR_QUERY_SERVER="http://127.0.0.1:$port/ahobquery.asp?"
 status=0
-for dll in AlmeRex/tests/bin/Debug/net48/AlmeRex.Tests.dll 002_SELLEDOR/tests/bin/Debug/net48/SELLEDOR.Tests.dll; do
+for dll in AlmeRex/tests/bin/Debug/net48/AlmeRex.Tests.dll SELLEDOR/tests/bin/Debug/net48/SELLEDOR.Tests.dll; do
   xvfb-run -a -s "-screen 0 1280x720x24" mono "$runner" "$dll" -parallel none -verbose | tee -a "$work/results" || status=1
 done
 awk '/Total:/ { gsub(",", ""); t += $3; e += $5; f += $7; s += $9 }

@@ -7,7 +7,7 @@ Public Class InstallerTests
         Dim Target As String = IO.Path.GetTempFileName()
         Installer.GetResource("add.zbt", Target)
         Installer.Close()
-        Dim Packed As String = IO.Path.Combine(AppContext.BaseDirectory, "../../../../../002_SELLEDOR/res/add.zbt")
+        Dim Packed As String = IO.Path.Combine(AppContext.BaseDirectory, "../../../../../SELLEDOR/res/add.zbt")
         Assert.Equal(IO.File.ReadAllBytes(Packed), IO.File.ReadAllBytes(Target))
     End Sub
 

@@ -3,11 +3,11 @@ Imports System.Windows.Forms
 
 ''' <summary>
 ''' The program's start against the query server replacement, which test.sh starts with
-''' --install on this repository's 002_SELLEDOR folder.
+''' --install on this repository's SELLEDOR folder.
 ''' </summary>
 Public Class StartTests
     Inherits OnTestThread
-    Private Shared ReadOnly Install As String = Repository & "002_SELLEDOR/"
+    Private Shared ReadOnly Install As String = Repository & "SELLEDOR/"
 
     <Fact>
     Public Sub RightSizedResSetGoesOnToLoading()

@@ -16,8 +16,8 @@ Public Class HandOverTests
 
     Private Shared Function CopyOfRelease() As String
         Dim Install As String = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N")) & "/"
-        For Each FilePath As String In IO.Directory.GetFiles(Repository & "002_SELLEDOR/res", "*", IO.SearchOption.AllDirectories)
-            Dim Target As String = Install & FilePath.Substring(Repository.Length + "002_SELLEDOR/".Length)
+        For Each FilePath As String In IO.Directory.GetFiles(Repository & "SELLEDOR/res", "*", IO.SearchOption.AllDirectories)
+            Dim Target As String = Install & FilePath.Substring(Repository.Length + "SELLEDOR/".Length)
             IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(Target))
             IO.File.Copy(FilePath, Target)
         Next

@@ -40,7 +40,7 @@ Public Module Program
             If Not GuiLogin.Visible Then Invoke("Login")
             Return
         End If
-        SELLEDOR.Setting.MySetting("Install Path") = Repository & "002_SELLEDOR/"
+        SELLEDOR.Setting.MySetting("Install Path") = Repository & "SELLEDOR/"
         Dim Start As New SELLEDOR.StartUpForm
         Start.Show()
         GetType(SELLEDOR.StartUpForm).GetMethod("StartInitialisation", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Start, {Nothing, EventArgs.Empty})
