@@ -238,33 +238,33 @@ Partial Public Class AppForm
                 SelledorUsr = ""
                 SelledorPwd = ""
 
-                Dim tmpStr As String = ""
-                Dim tmpLong As Long = tmp.Rows(0)(0)
-                Dim t1 As Integer = 0
-                Dim t2 As Integer = 0
-                Dim t3 As Integer = 0
+                Dim WaitText As String = ""
+                Dim Seconds As Long = tmp.Rows(0)(0)
+                Dim Days As Integer = 0
+                Dim Hours As Integer = 0
+                Dim Minutes As Integer = 0
 
-                If tmpLong >= 86400 Then
-                    t1 = Int(tmpLong / 86400)
-                    tmpLong -= t1 * 86400
+                If Seconds >= 86400 Then
+                    Days = Int(Seconds / 86400)
+                    Seconds -= Days * 86400
                 End If
-                If tmpLong >= 3600 Then
-                    t2 = Int(tmpLong / 3600)
-                    tmpLong -= t2 * 3600
+                If Seconds >= 3600 Then
+                    Hours = Int(Seconds / 3600)
+                    Seconds -= Hours * 3600
                 End If
-                If tmpLong >= 60 Then
-                    t3 = Int(tmpLong / 60)
-                    tmpLong -= t3 * 60
+                If Seconds >= 60 Then
+                    Minutes = Int(Seconds / 60)
+                    Seconds -= Minutes * 60
                 End If
 
-                If t1 > 0 Then tmpStr &= t1 & " " & TrText(49) & " "
-                If t2 > 0 Then tmpStr &= t2 & " " & TrText(51) & " "
-                If t3 > 0 Then tmpStr &= t3 & " " & TrText(50) & " "
-                If tmpLong > 0 Then tmpStr &= tmpLong & " " & TrText(52) & " "
+                If Days > 0 Then WaitText &= Days & " " & TrText(49) & " "
+                If Hours > 0 Then WaitText &= Hours & " " & TrText(51) & " "
+                If Minutes > 0 Then WaitText &= Minutes & " " & TrText(50) & " "
+                If Seconds > 0 Then WaitText &= Seconds & " " & TrText(52) & " "
 
-                tmpStr = Trim(tmpStr)
+                WaitText = Trim(WaitText)
 
-                ShowMessage(TrText(47), String.Format(TrText(48), tmpStr), "ok")
+                ShowMessage(TrText(47), String.Format(TrText(48), WaitText), "ok")
                 TxtLoginName.Focus()
 
         End Select

@@ -27,14 +27,14 @@ Partial Public Class AppForm
         For Each MyButton In GuiStages.GuiButtons
             MyButton.Visible = True
         Next
-        Dim VDFlag As Boolean = False
+        Dim DisabledFound As Boolean = False
         For Each MyRow As DataRow In MyGSP.Rows
             For Each MyButton In GuiStages.GuiButtons
                 If MyButton.StageID = MyRow.Item(0) Then
                     ' Once any row comes back DISABLED, every stage matched after it is disabled
                     ' whatever its own status, so the row order from GetUserProgress decides where
                     ' the unlocked run ends.
-                    If VDFlag Then
+                    If DisabledFound Then
                         'this stage should have been disabled 
                         MyButton.Enabled = False
                         Exit For
@@ -42,7 +42,7 @@ Partial Public Class AppForm
                     Select Case MyRow.Item(1)
                         Case "DISABLED"
                             MyButton.Enabled = False
-                            VDFlag = True
+                            DisabledFound = True
                         Case "ENABLED"
                             MyButton.Enabled = True
                             MyButton.StageStatus = ZsButton.StageSituations.Undone

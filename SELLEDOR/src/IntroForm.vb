@@ -48,7 +48,7 @@ Public Class IntroForm
 	Private Fd As Brush
 
 	Private Kaleido As New Collection(Of Rectangle)
-	Private KPic As Pen
+	Private KaleidoPen As Pen
 	Private CurrentBeat As Integer = 0
 
 	Private Sub Starting(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -65,7 +65,7 @@ Public Class IntroForm
 		GBmp.DrawImage(BgPicFS, New Rectangle(0, 0, Width, Height), New Rectangle(0, 0, 3840, 2160), GraphicsUnit.Pixel)
 		' Half-alpha black darkens the texture before it becomes the kaleidoscope pen.
 		GBmp.FillRectangle(New SolidBrush(Color.FromArgb(128, 0, 0, 0)), New Rectangle(0, 0, Width, Height))
-		KPic = New Pen(New TextureBrush(BgPic))
+		KaleidoPen = New Pen(New TextureBrush(BgPic))
 		BgPicFS.Dispose()
 		GBmp.Dispose()
 
@@ -194,12 +194,12 @@ Public Class IntroForm
 		Dim bytesRead As Integer = 0
 		Dim CurrentBuffer(BytesPerSample - 1) As Byte
 
-		Dim Wx(3) As Integer
+		Dim LineEnds(3) As Integer
 		Dim SpeedFac(3) As Integer
-		Wx(0) = AppRnd.Next(50, Width - 50)
-		Wx(1) = AppRnd.Next(50, Height - 50)
-		Wx(2) = AppRnd.Next(50, Width - 50)
-		Wx(3) = AppRnd.Next(50, Height - 50)
+		LineEnds(0) = AppRnd.Next(50, Width - 50)
+		LineEnds(1) = AppRnd.Next(50, Height - 50)
+		LineEnds(2) = AppRnd.Next(50, Width - 50)
+		LineEnds(3) = AppRnd.Next(50, Height - 50)
 
 		SpeedFac(0) = 3
 		SpeedFac(1) = 4
@@ -227,34 +227,34 @@ Public Class IntroForm
 			LeftVolume = meter.AudioMeterInformation.PeakValues(0) * 100
 			RightVolume = meter.AudioMeterInformation.PeakValues(1) * 100
 
-			Wx(0) += SpeedFac(0)
-			Wx(1) += SpeedFac(1)
-			Wx(2) += SpeedFac(2)
-			Wx(3) += SpeedFac(3)
+			LineEnds(0) += SpeedFac(0)
+			LineEnds(1) += SpeedFac(1)
+			LineEnds(2) += SpeedFac(2)
+			LineEnds(3) += SpeedFac(3)
 
 			' Reverses at an edge and steps back inside.
-			If Wx(0) < 0 Or Wx(0) > Width Then
+			If LineEnds(0) < 0 Or LineEnds(0) > Width Then
 				SpeedFac(0) = -SpeedFac(0)
-				Wx(0) += SpeedFac(0)
+				LineEnds(0) += SpeedFac(0)
 			End If
 
-			If Wx(1) < 0 Or Wx(1) > Height Then
+			If LineEnds(1) < 0 Or LineEnds(1) > Height Then
 				SpeedFac(1) = -SpeedFac(1)
-				Wx(1) += SpeedFac(1)
+				LineEnds(1) += SpeedFac(1)
 			End If
 
-			If Wx(2) < 0 Or Wx(2) > Width Then
+			If LineEnds(2) < 0 Or LineEnds(2) > Width Then
 				SpeedFac(2) = -SpeedFac(2)
-				Wx(2) += SpeedFac(2)
+				LineEnds(2) += SpeedFac(2)
 			End If
 
-			If Wx(3) < 0 Or Wx(3) > Height Then
+			If LineEnds(3) < 0 Or LineEnds(3) > Height Then
 				SpeedFac(3) = -SpeedFac(3)
-				Wx(3) += SpeedFac(3)
+				LineEnds(3) += SpeedFac(3)
 			End If
 
 			' Used as two line end points, not a rectangle; the last 50 form a trail.
-			Kaleido.Add(New Rectangle(Wx(0), Wx(1), Wx(2), Wx(3)))
+			Kaleido.Add(New Rectangle(LineEnds(0), LineEnds(1), LineEnds(2), LineEnds(3)))
 			If Kaleido.Count > 50 Then Kaleido.RemoveAt(0)
 
 			Invalidate()
@@ -288,10 +288,10 @@ Public Class IntroForm
 
 		For Each r As Rectangle In Kaleido
 			' Each line drawn four times, mirrored both ways.
-			e.Graphics.DrawLine(KPic, r.X, r.Y, r.Width, r.Height)
-			e.Graphics.DrawLine(KPic, Width - r.X, r.Y, Width - r.Width, r.Height)
-			e.Graphics.DrawLine(KPic, r.X, Height - r.Y, r.Width, Height - r.Height)
-			e.Graphics.DrawLine(KPic, Width - r.X, Height - r.Y, Width - r.Width, Height - r.Height)
+			e.Graphics.DrawLine(KaleidoPen, r.X, r.Y, r.Width, r.Height)
+			e.Graphics.DrawLine(KaleidoPen, Width - r.X, r.Y, Width - r.Width, r.Height)
+			e.Graphics.DrawLine(KaleidoPen, r.X, Height - r.Y, r.Width, Height - r.Height)
+			e.Graphics.DrawLine(KaleidoPen, Width - r.X, Height - r.Y, Width - r.Width, Height - r.Height)
 		Next
 
 

@@ -20,7 +20,7 @@ Public Class StartUpForm
     Private BgBrush As New SolidBrush(Color.FromArgb(128, 32, 64))
     Private FgBrush As New SolidBrush(Color.FromArgb(32, 64, 128))
     Private ProgressText As String = ""
-    Private Szf As SizeF
+    Private ProgressTextSize As SizeF
     Private ProgressFont As Font
     Private WithEvents Starter As New Timer
 
@@ -179,9 +179,9 @@ Public Class StartUpForm
         ' Fill width is the inner width times the fraction done. At scale 1 the inner width is 640
         ' - 10 = 630, so half way draws 315 pixels.
         e.Graphics.FillRectangle(FgBrush, New Rectangle(5 * AppScale.Width, 5 * AppScale.Height, (Me.Width - 10 * AppScale.Width) / ToDoCount * CurrentProgress, Me.Height - 10 * AppScale.Height))
-        Szf = e.Graphics.MeasureString(ProgressText, ProgressFont)
+        ProgressTextSize = e.Graphics.MeasureString(ProgressText, ProgressFont)
         ' The text is centred using the size measured just above.
-        e.Graphics.DrawString(ProgressText, ProgressFont, Brushes.White, New Point((Me.Width - Szf.Width) / 2, (Me.Height - Szf.Height) / 2))
+        e.Graphics.DrawString(ProgressText, ProgressFont, Brushes.White, New Point((Me.Width - ProgressTextSize.Width) / 2, (Me.Height - ProgressTextSize.Height) / 2))
     End Sub
 
     ''' <summary>
@@ -305,7 +305,7 @@ Public Class StartUpForm
     ''' </summary>
     Private Sub LoadObjects()
 
-        Dim Otbmp As Bitmap = Image.FromFile(GdiPath(AppRoot & "res\objects.zso"))
+        Dim ObjectSheet As Bitmap = Image.FromFile(GdiPath(AppRoot & "res\objects.zso"))
         UpdateProgress()
         ' Rectangle is a structure, so Nothing gives an empty rectangle whose fields are filled in
         ' the loop.
@@ -332,16 +332,16 @@ Public Class StartUpForm
                 UpdateProgress()
                 Src.Height = 128
                 UpdateProgress()
-                G.DrawImage(Otbmp, Trg, Src, GraphicsUnit.Pixel)
+                G.DrawImage(ObjectSheet, Trg, Src, GraphicsUnit.Pixel)
                 UpdateProgress()
                 G.Dispose()
                 UpdateProgress()
             Next
         Next
-        Otbmp.Dispose()
+        ObjectSheet.Dispose()
         UpdateProgress()
 
-        Otbmp = Image.FromFile(GdiPath(AppRoot & "res\reviewobjects.zso"))
+        ObjectSheet = Image.FromFile(GdiPath(AppRoot & "res\reviewobjects.zso"))
         UpdateProgress()
         ' The reviewobjects sheet is read at twice the target size: 200x200 becomes 100x100,
         ' 360x120 becomes 180x60 and 160x80 becomes 80x40. Each result is then scaled by AppScale.
@@ -357,35 +357,35 @@ Public Class StartUpForm
         UpdateProgress()
         G = Graphics.FromImage(ReviewObjects(0))
         UpdateProgress()
-        G.DrawImage(Otbmp, New Rectangle(0, 0, ReviewObjects(0).Width, ReviewObjects(0).Height), New Rectangle(0, 0, 200, 200), GraphicsUnit.Pixel)
+        G.DrawImage(ObjectSheet, New Rectangle(0, 0, ReviewObjects(0).Width, ReviewObjects(0).Height), New Rectangle(0, 0, 200, 200), GraphicsUnit.Pixel)
         UpdateProgress()
         G.Dispose()
         UpdateProgress()
         G = Graphics.FromImage(ReviewObjects(1))
         UpdateProgress()
-        G.DrawImage(Otbmp, New Rectangle(0, 0, ReviewObjects(1).Width, ReviewObjects(1).Height), New Rectangle(200, 0, 360, 120), GraphicsUnit.Pixel)
+        G.DrawImage(ObjectSheet, New Rectangle(0, 0, ReviewObjects(1).Width, ReviewObjects(1).Height), New Rectangle(200, 0, 360, 120), GraphicsUnit.Pixel)
         UpdateProgress()
         G.Dispose()
         UpdateProgress()
         G = Graphics.FromImage(ReviewObjects(2))
         UpdateProgress()
-        G.DrawImage(Otbmp, New Rectangle(0, 0, ReviewObjects(2).Width, ReviewObjects(2).Height), New Rectangle(560, 0, 360, 120), GraphicsUnit.Pixel)
+        G.DrawImage(ObjectSheet, New Rectangle(0, 0, ReviewObjects(2).Width, ReviewObjects(2).Height), New Rectangle(560, 0, 360, 120), GraphicsUnit.Pixel)
         UpdateProgress()
         G.Dispose()
         UpdateProgress()
         G = Graphics.FromImage(ReviewObjects(3))
         UpdateProgress()
-        G.DrawImage(Otbmp, New Rectangle(0, 0, ReviewObjects(3).Width, ReviewObjects(3).Height), New Rectangle(920, 0, 360, 120), GraphicsUnit.Pixel)
+        G.DrawImage(ObjectSheet, New Rectangle(0, 0, ReviewObjects(3).Width, ReviewObjects(3).Height), New Rectangle(920, 0, 360, 120), GraphicsUnit.Pixel)
         UpdateProgress()
         G.Dispose()
         UpdateProgress()
         G = Graphics.FromImage(ReviewObjects(4))
         UpdateProgress()
-        G.DrawImage(Otbmp, New Rectangle(0, 0, ReviewObjects(4).Width, ReviewObjects(4).Height), New Rectangle(200, 120, 160, 80), GraphicsUnit.Pixel)
+        G.DrawImage(ObjectSheet, New Rectangle(0, 0, ReviewObjects(4).Width, ReviewObjects(4).Height), New Rectangle(200, 120, 160, 80), GraphicsUnit.Pixel)
         UpdateProgress()
         G.Dispose()
         UpdateProgress()
-        Otbmp.Dispose()
+        ObjectSheet.Dispose()
         UpdateProgress()
 
     End Sub
