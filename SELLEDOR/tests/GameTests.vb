@@ -23,7 +23,7 @@ Public Class GameTests
 
     Private Shared Sub Play(ByVal User As String, ByVal Stage As String, ByVal Moves As IEnumerable(Of (Ready As Func(Of Boolean), Act As Action)))
         Boot()
-        JobTests.NewAccount(User)
+        AppFormTests.NewAccount(User)
         Dim Steps As New List(Of (Ready As Func(Of Boolean), Act As Action)) From {
             (Function() GuiLogin.Visible, Sub() LogIn(User, "parola")),
             (Function() GuiMenu.Visible, Sub() Invoke("StartGame", Stage)),
@@ -69,13 +69,13 @@ Public Class GameTests
         ' with three lives, and each finished level gives one more.
         Play("bul1", "07", RightsThenWrongs(BtnFindObjects, 30, 7))
         Assert.Equal(5, CInt(GameStat.Level))
-        Assert.Equal("COMPLETED", JobTests.StageStates("bul1")("07"))
+        Assert.Equal("COMPLETED", AppFormTests.StageStates("bul1")("07"))
     End Sub
 
     <Fact>
     Public Sub NumberSquareIsPickedFromTheSmallestUp()
         Play("kare1", "21", RightsThenWrongs(BtnFindObjects, 2, 3))
-        Assert.NotEqual("COMPLETED", JobTests.StageStates("kare1")("21"))
+        Assert.NotEqual("COMPLETED", AppFormTests.StageStates("kare1")("21"))
     End Sub
 
     <Fact>

@@ -11,7 +11,7 @@ Public Class StoryEditorTests
     <Fact>
     Public Sub EditorSavesLoadsAndPreviewsAStory()
         Boot()
-        JobTests.NewAccount("editor1")
+        AppFormTests.NewAccount("editor1")
         Run((Function() GuiLogin.Visible, Sub() LogIn("editor1", "parola")))
         Dim Editor As New SELLEDOR.StoryEditor
         Editor.Show()
@@ -54,7 +54,7 @@ Public Class StoryEditorTests
                                                Assert.False(Editor.Visible)
                                                Click("MsgOk")
                                            End Sub)}
-        Steps.AddRange(JobTests.ReadAndAnswer())
+        Steps.AddRange(AppFormTests.ReadAndAnswer())
         Run(Steps.ToArray())
         Assert.Equal(StoryID, CLng(SELLEDOR.Database.Retrieve("dbo.GetLastReadingPerformance N'editor1',N'parola'").Rows(0)(2)))
         Assert.True(Editor.Visible)

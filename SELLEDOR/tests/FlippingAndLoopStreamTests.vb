@@ -1,9 +1,9 @@
 Imports System.Drawing
 
 ''' <summary>
-''' Rules of the pieces the program lacked: the flip-board faces and the looping music stream.
+''' Rules of the flip-board faces and the looping music stream.
 ''' </summary>
-Public Class GapTests
+Public Class FlippingAndLoopStreamTests
 
     <Fact>
     Public Sub GenerateScalesEachFaceHalfFromItsColumn()

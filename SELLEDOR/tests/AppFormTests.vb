@@ -2,9 +2,9 @@ Imports System.Windows.Forms
 Imports SELLEDOR.GlobalDeclerations
 
 ''' <summary>
-''' The program's everyday jobs, run in this process against the query server replacement.
+''' The main form's screens, run in this process against the query server replacement.
 ''' </summary>
-Public Class JobTests
+Public Class AppFormTests
     Inherits OnTestThread
 
     Friend Shared Sub NewAccount(ByVal Login As String)
