@@ -191,7 +191,7 @@ Partial Public Class StoryEditor
         ChangeMade = False
     End Sub
     Private Sub BtPreview_Click(sender As Object, e As EventArgs) Handles btPreview.Click
-        If CStr(dbStoryID.Text) = "" Then Exit Sub
+        If dbStoryID.Text = "" Then Exit Sub
         Dim Scram As Graphic.TextScramble
         ' These cases must match the combo box items exactly. Any other text falls back to plain
         ' text.
