@@ -41,12 +41,14 @@ Public Module Program
             Return
         End If
         SELLEDOR.Setting.MySetting("Install Path") = Repository & "SELLEDOR/"
+        ' The background sound is off for this process only: under Mono, with no audio device, its
+        ' loop keeps a pool thread busy, which can leave the runner no thread to go on with, and one
+        ' still looping when the tests end keeps the runner from unloading them.
+        GetType(SELLEDOR.Sound).GetField("AudioOn", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(AppSound, False)
         Dim Start As New SELLEDOR.StartUpForm
         Start.Show()
         GetType(SELLEDOR.StartUpForm).GetMethod("StartInitialisation", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Start, {Nothing, EventArgs.Empty})
         App = SELLEDOR.My.MyProject.Forms.AppForm
-        ' A background sound that still loops when the tests end would keep the runner from unloading them.
-        AddHandler AppDomain.CurrentDomain.DomainUnload, Sub(Sender, E) AppSound.StopBg()
         Run((Function() GuiLogin.Visible AndAlso CStr(Field("CurrentScreen")) = "LOGIN", Sub() Return))
     End Sub
 
