@@ -169,7 +169,7 @@ Public Module Graphic
         Dim _LocCurrent As New PointF(0, 0)
 
         Dim sPartBufer() As String, lngW As Single
-        Dim hdtp_min As Single = 0.0, hdtp_max As Single = 100.0
+        Dim GapWidth As Single = 0.0, TrialSize As Single = 100.0
 
         Dim prefix As String = "", postfix As String = "", singleword As String = ""
 
@@ -375,15 +375,15 @@ Public Module Graphic
         ' Binary search of the font size between 0 and 200. Taller text lowers the upper bound and
         ' shorter text raises the lower bound.
         Do
-            hdtp_max = (maxSize + minSize) / 2
+            TrialSize = (maxSize + minSize) / 2
             If fntP IsNot Nothing Then fntP.Dispose()
-            fntP = New Font(FontFamily, hdtp_max)
+            fntP = New Font(FontFamily, TrialSize)
             HeightCalculator.CalculateHeight(g, sText, fntP, Wdt)
 
             If HeightCalculator.CalculatedTextHeight > Hgt Then
-                maxSize = hdtp_max
+                maxSize = TrialSize
             ElseIf HeightCalculator.CalculatedTextHeight < Hgt Then
-                minSize = hdtp_max
+                minSize = TrialSize
             Else
                 Exit Do
             End If
@@ -429,7 +429,6 @@ Public Module Graphic
                 ' Only lines broken for width are justified. Paragraph ends and the final line
                 ' stay left-aligned.
                 If fLineFeed = True Then
-                    ReDim sPartBufer(sLine.Split(" ").Length - 1)
                     sPartBufer = sLine.Split(" ")
                     lngW = 0
                     For sIndx As Integer = 0 To sPartBufer.Length - 1 Step 1
@@ -438,11 +437,11 @@ Public Module Graphic
                     ' Spare width is spread evenly over the gaps. Words of 80, 90 and 70 in a
                     ' width of 300 give two gaps of 30. Math.Max avoids dividing by zero on a
                     ' one-word line.
-                    hdtp_min = (Wdt - lngW) / Math.Max(1, sPartBufer.Length - 1)
+                    GapWidth = (Wdt - lngW) / Math.Max(1, sPartBufer.Length - 1)
                     For lngPerfBreak As Integer = 0 To sPartBufer.Length - 2 Step 1
                         S = g.MeasureString(sPartBufer(lngPerfBreak), fntP)
                         g.DrawString(sPartBufer(lngPerfBreak), fntP, TextColor, _LocCurrent)
-                        _LocCurrent.X += S.Width + hdtp_min
+                        _LocCurrent.X += S.Width + GapWidth
                     Next
                     S = g.MeasureString(sPartBufer(sPartBufer.Length - 1), fntP)
                     ' The last word is right-aligned so the line meets the right edge exactly.
